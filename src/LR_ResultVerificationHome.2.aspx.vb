@@ -6,8 +6,8 @@ Imports System.Text
 Imports System.Text.RegularExpressions
 Imports System.Linq
 Imports System.IO
-Imports Cylaza.Sysatro.CAS.Domain
-Imports Cylaza.Sysatro.CAS.Core
+Imports Cylaza.Mediware.CAS.Domain
+Imports Cylaza.Mediware.CAS.Core
 Imports System.Web
 Imports System.Web.SessionState
 Imports System.Configuration
@@ -34,7 +34,7 @@ Partial Class LR_ResultVerificationHome
             PtId = paramData("ptNo")
             genFun = New GenFunction()
             sb = New StringBuilder()
-            bizP = New Cylaza.Sysatro.CAS.Domain.PatientBLL
+            bizP = New Cylaza.Mediware.CAS.Domain.PatientBLL
             TblName = New DataTable()
             If (PtId.ToString().Trim().Length > 0) Then
                 TblName = bizP.GetPatientById(PtId, "", "", "", "")
@@ -46,12 +46,12 @@ Partial Class LR_ResultVerificationHome
                 patName = TblName.Rows(0)("PTC_PTNAME").ToString()
             End If
             Dim tblCommon As New Table()
-            Dim bizMenu As New Cylaza.Sysatro.CAS.Domain.MenuBLL()
+            Dim bizMenu As New Cylaza.Mediware.CAS.Domain.MenuBLL()
             dtMenuDetails = bizMenu.GetUserMenuData(CStr(HttpContext.Current.Session("HoCode")), CStr(HttpContext.Current.Session("UserCode")), CStr(HttpContext.Current.Session("UserName")), "LR", "S", "")
             i = 0
             i = dtMenuDetails.Select("CMENU_UNIQUEID='ALLOW_TO_VIEW_HIDDEN_RESU'").Count
             dtPrint = New DataTable
-            bizLR = New Cylaza.Sysatro.CAS.Domain.LabResultBLL()
+            bizLR = New Cylaza.Mediware.CAS.Domain.LabResultBLL()
             dtPrint.Columns.Add("BmcSlno")
             dtPrint.Columns.Add("BmcCnt")
             dtPrint.Columns.Add("BmNo")
@@ -154,7 +154,7 @@ Partial Class LR_ResultVerificationHome
     Public Shared Function CheckLabResultVerifiedAndPrinted(ByVal paramData As Dictionary(Of String, String)) As String
         Dim BizLabResultBLL As New LabResultBLL
         Dim dt As DataTable = New DataTable
-        Dim verifyDto As Cylaza.Sysatro.CAS.Core.LabResultVerifyDTO
+        Dim verifyDto As Cylaza.Mediware.CAS.Core.LabResultVerifyDTO
         Dim htmlOutput As New StringBuilder()
         Dim genFun = New GenFunction()
         verifyDto = New LabResultVerifyDTO()

@@ -1,7 +1,7 @@
 Imports System.Data.OleDb
-Imports Cylaza.Sysatro.CAS.Domain
+Imports Cylaza.Mediware.CAS.Domain
 Imports System.Web.Services
-Imports Cylaza.Sysatro.CAS.Core
+Imports Cylaza.Mediware.CAS.Core
 Imports System.IO
 Imports System.Web.HttpContext
 Imports System.Reflection

@@ -1,5 +1,5 @@
 Imports System.Web.Security
-Imports CylazaFx40.Mediware.CAS.Core
+Imports Cylaza.Mediware.CAS.Core
 
 Partial Public Class LR_ResultVerificationHome
     Inherits System.Web.UI.Page
