@@ -18,5 +18,5 @@ if ! mariadb-admin --socket="$DB_SOCK" ping >/dev/null 2>&1; then
 fi
 mariadb --socket="$DB_SOCK" -e "CREATE DATABASE IF NOT EXISTS labdb CHARACTER SET utf8mb4;
   CREATE USER IF NOT EXISTS 'lab'@'127.0.0.1' IDENTIFIED BY 'lab'; GRANT ALL ON labdb.* TO 'lab'@'127.0.0.1';"
-cat db/schema.sql db/seed*.sql | mariadb --socket="$DB_SOCK" labdb
+cat db/schema.sql db/seed/*.sql | mariadb --socket="$DB_SOCK" labdb
 stop_db() { [ "$DB_STARTED" = 1 ] && kill "$(cat "$DB_DIR/mysqld.pid")" 2>/dev/null; true; }

@@ -45,7 +45,7 @@ Public Module TestSupport
         Dim db As String = Path.Combine(dir.FullName, "db")
         Using conn As New MySqlConnection(ConfigurationManager.ConnectionStrings("LabDb").ConnectionString)
             conn.Open()
-            For Each file As String In {Path.Combine(db, "schema.sql")}.Concat(Directory.GetFiles(db, "seed*.sql").OrderBy(Function(f) f, StringComparer.Ordinal))
+            For Each file As String In {Path.Combine(db, "schema.sql")}.Concat(Directory.GetFiles(Path.Combine(db, "seed"), "*.sql").OrderBy(Function(f) f, StringComparer.Ordinal))
                 Using cmd As New MySqlCommand(IO.File.ReadAllText(file), conn)
                     cmd.ExecuteNonQuery()
                 End Using
