@@ -4,4 +4,9 @@ set -euo pipefail
 cd "$(dirname "$0")/.."
 . scripts/db.sh
 trap stop_db EXIT
-dotnet test tests/Tests.vbproj "$@"
+set +e
+dotnet test tests/Tests.vbproj "$@" | tee "$DB_DIR/test.log"
+rc=${PIPESTATUS[0]}
+# the plain closing line: N passed, N failed
+sed -nE 's/.*Failed: +([0-9]+), Passed: +([0-9]+), Skipped: +([0-9]+).*/\2 passed, \1 failed, \3 skipped/p' "$DB_DIR/test.log"
+exit "$rc"
