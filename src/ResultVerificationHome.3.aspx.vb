@@ -530,8 +530,8 @@ Partial Public Class LR_ResultVerificationHome
                                 Dim strReason As String = ""
                                 Dim strUser As String = ""
                                 If dasPrintBlock.Rows.Count > 0 Then
-                                    strReason = "data-BlockReason=" & IIf(IsDBNull(dasPrintBlock.Rows(0)("RBC_REASON")), "", dasPrintBlock.Rows(0)("RBC_REASON"))
-                                    strUser = "data-BlockUser=" & IIf(IsDBNull(dasPrintBlock.Rows(0)("BlkUsName")), "", dasPrintBlock.Rows(0)("BlkUsName"))
+                                    strReason = "data-BlockReason='" & IIf(IsDBNull(dasPrintBlock.Rows(0)("RBC_REASON")), "", dasPrintBlock.Rows(0)("RBC_REASON")) & "'"
+                                    strUser = "data-BlockUser='" & IIf(IsDBNull(dasPrintBlock.Rows(0)("BlkUsName")), "", dasPrintBlock.Rows(0)("BlkUsName")) & "'"
                                 Else
                                     strReason = "data-BlockReason=''"
                                     strUser = "data-BlockUser=''"
