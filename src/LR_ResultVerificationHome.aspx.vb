@@ -82,7 +82,7 @@ Partial Class LR_ResultVerificationHome
                             Else
                                 Return "C Not A Valid Procedure !"
                             End If
-                            i = i + 6
+                            i = IntStartIndex + TestResult.Length
                         Case Else
                             i = i + 1
                     End Select
