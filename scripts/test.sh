@@ -1,9 +1,12 @@
 #!/usr/bin/env bash
-# The test command: builds src/ and tests/ and runs the tests against this checkout's own MariaDB.
+# The test command: builds src/ and tests/ and runs the tests against this checkout's own MariaDB
+# and, for the tests over HTTP, the site (scripts/site.sh).
 set -euo pipefail
 cd "$(dirname "$0")/.."
 . scripts/db.sh
-trap stop_db EXIT
+. scripts/site.sh
+trap 'stop_site; stop_db' EXIT
+start_site
 set +e
 dotnet test tests/Tests.vbproj "$@" | tee "$DB_DIR/test.log"
 rc=${PIPESTATUS[0]}
