@@ -9,7 +9,7 @@ start_site() {
   dotnet build -nologo -v q src/App.vbproj
   dotnet build -nologo -v q stubs/SignIn/SignIn.vbproj
   cp src/bin/Debug/net461/*.dll stubs/SignIn/bin/Debug/net461/SignIn.dll "$SITE_DIR/bin/"
-  [ -d node_modules/jquery ] || npm install --no-audit --no-fund >/dev/null
+  [ -d node_modules/jquery ] || npm ci --no-audit --no-fund >/dev/null
   mkdir -p "$SITE_DIR/js" && cp node_modules/jquery/dist/jquery.min.js "$SITE_DIR/js/"
   if ! curl -s -o /dev/null http://127.0.0.1:8080/; then
     export MONO_IOMAP=all

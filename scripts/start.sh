@@ -10,4 +10,4 @@ trap 'stop_site; stop_db' EXIT
 start_site
 trap 'exit 0' INT TERM
 echo "Site: http://127.0.0.1:8080/LabResult/ResultVerificationHome.aspx (Ctrl-C stops it)"
-while true; do sleep 3600 & wait $!; done
+while sleep 1; do :; done

@@ -24,7 +24,7 @@ Namespace ASP
             Dim title As New HtmlTitle()
             title.Text = "Result Verification"
             CType(head, IParserAccessor).AddParsedSubObject(title)
-            CType(head, IParserAccessor).AddParsedSubObject(New LiteralControl(vbLf & "    <style type=""text/css"">.Dialog { position: absolute; z-index: 10; background: #fff; border: 1px solid #888; padding: 8px; }</style>" & vbLf & "    "))
+            CType(head, IParserAccessor).AddParsedSubObject(New LiteralControl(vbLf & "    <link rel=""icon"" href=""data:,"" />" & vbLf & "    <style type=""text/css"">.Dialog { position: absolute; z-index: 10; background: #fff; border: 1px solid #888; padding: 8px; }</style>" & vbLf & "    "))
             CType(head, IParserAccessor).AddParsedSubObject(Placeholder("MasterHead"))
             parser.AddParsedSubObject(head)
             parser.AddParsedSubObject(New LiteralControl(vbLf & "<body>" & vbLf))

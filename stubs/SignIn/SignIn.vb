@@ -34,7 +34,7 @@ Public Class SignInHandler
                 End While
             End Using
             context.Response.ContentType = "text/html"
-            context.Response.Write("<!DOCTYPE html><html><head><title>Sign in</title></head><body><form method=""post"">" &
+            context.Response.Write("<!DOCTYPE html><html><head><title>Sign in</title><link rel=""icon"" href=""data:,"" /></head><body><form method=""post"">" &
                                    "<select name=""user"">" & options & "</select> <input type=""submit"" value=""Sign in"" /></form></body></html>")
         End Using
     End Sub

@@ -1,0 +1,105 @@
+Imports System.Configuration
+Imports System.Net
+Imports System.Net.Http
+Imports System.Text.RegularExpressions
+Imports MySqlConnector
+
+''' <summary>
+''' The page opened over HTTP, on the site that scripts/test.sh starts on 127.0.0.1:8080.
+''' </summary>
+Public Class SiteTests
+    Private Const Site As String = "http://127.0.0.1:8080"
+    Private Const PageUrl As String = Site & "/LabResult/ResultVerificationHome.aspx"
+
+    ''' <summary>
+    ''' A client with its own cookies, signed in as the seed user through the sign-in stand-in (none when Nothing).
+    ''' </summary>
+    Private Function Client(ByVal userCode As String) As HttpClient
+        Dim c As New HttpClient(New HttpClientHandler With {.CookieContainer = New CookieContainer(), .AllowAutoRedirect = False})
+        If userCode IsNot Nothing Then
+            Dim r = c.PostAsync(Site & "/Login.aspx", New FormUrlEncodedContent(Param("user", userCode))).Result
+            Assert.Equal(HttpStatusCode.Found, r.StatusCode)
+        End If
+        Return c
+    End Function
+
+    Private Function Html(ByVal r As HttpResponseMessage) As String
+        Assert.Equal(HttpStatusCode.OK, r.StatusCode)
+        Return r.Content.ReadAsStringAsync().Result
+    End Function
+
+    Private Function Value(ByVal page As String, ByVal id As String) As String
+        Return Regex.Match(page, "id=""ctl00_DoctorContentPlaceHolder_" & id & """[^>]*value=""([^""]*)""").Groups(1).Value
+    End Function
+
+    Private Function Options(ByVal page As String, ByVal id As String) As String
+        Dim sel As String = Regex.Match(page, "id=""ctl00_DoctorContentPlaceHolder_" & id & """[^>]*>(.*?)</select>", RegexOptions.Singleline).Groups(1).Value
+        Return String.Join(",", Regex.Matches(sel, "value=""([^""]*)""").Cast(Of Match)().Select(Function(m) m.Groups(1).Value))
+    End Function
+
+    ''' <summary>
+    ''' The procedure groups ticked in the group chooser, in its order.
+    ''' </summary>
+    Private Function CheckedGroups(ByVal page As String) As String
+        Return String.Join(",", Regex.Matches(page, "<li data-Nscode=(\w+)><a[^>]*><input type='checkbox'\s+checked").Cast(Of Match)().Select(Function(m) m.Groups(1).Value))
+    End Function
+
+    Private Sub SetLabParameters(ByVal serviceNoSearch As String, ByVal showCancelReason As String)
+        Using conn As New MySqlConnection(ConfigurationManager.ConnectionStrings("LabDb").ConnectionString)
+            conn.Open()
+            Dim cmd As New MySqlCommand("UPDATE LAB_PARAMETER SET LPC_ENABLESRVCENOSEARCH = @p0, LPC_SHOWCANCELREASON = @p1 WHERE MH_CODE = 'H01'", conn)
+            cmd.Parameters.AddWithValue("@p0", serviceNoSearch)
+            cmd.Parameters.AddWithValue("@p1", showCancelReason)
+            cmd.ExecuteNonQuery()
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub SignedInPageShowsTheLabsDatesListsAndRights()
+        Dim page As String = Html(Client("U01").GetAsync(PageUrl).Result)
+        ' from the lab's back days (7 for H01) to today
+        Assert.Equal(Date.Today.AddDays(-7).ToString("dd/MM/yyyy"), Value(page, "txtFdate"))
+        Assert.Equal(Date.Today.ToString("dd/MM/yyyy"), Value(page, "txtTdate"))
+        Assert.Contains("$('#lblSelectedDate').text('" & Date.Today.ToString("dd MMM yyyy", Globalization.CultureInfo.InvariantCulture) & "');", page)
+        Assert.Equal(",H01,H02", Options(page, "cmbClinic"))
+        Assert.Contains(">City Hospital</option>", page)
+        Assert.Contains(">Lake Clinic</option>", page)
+        Assert.Equal("BW,PW,PN,SW,WW,SR", Options(page, "cmbWiseSelection"))
+        Assert.Equal("0,R03,R01,R02", Options(page, "ddlCancelreason"))
+        Assert.Equal("BIOC,HAEM,SERO", CheckedGroups(page))
+        Assert.Contains("id=""ctl00_DoctorContentPlaceHolder_chkDoubleVeri""", page)
+    End Sub
+
+    <Fact>
+    Public Sub WhatTheLabOrTheUserDoesNotEnableIsLeftOut()
+        ResetDatabase()
+        Try
+            SetLabParameters("N", "N")
+            Dim page As String = Html(Client("U02").GetAsync(PageUrl).Result)
+            Assert.Equal("BW,PW,PN,SW,WW", Options(page, "cmbWiseSelection"))
+            Assert.Equal("", Options(page, "ddlCancelreason"))
+            Assert.DoesNotContain("chkDoubleVeri", page)
+        Finally
+            ResetDatabase()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub NotSignedInGoesToTheSignInPage()
+        Dim r = Client(Nothing).GetAsync(PageUrl).Result
+        Assert.Equal(HttpStatusCode.Found, r.StatusCode)
+        Assert.Equal("/Login.aspx?ReturnUrl=%2fLabResult%2fResultVerificationHome.aspx", r.Headers.Location.OriginalString)
+    End Sub
+
+    <Fact>
+    Public Sub LoadHomePostbackKeepsTheChosenProcedureGroups()
+        Dim c As HttpClient = Client("U01")
+        Dim page As String = Html(c.GetAsync(PageUrl).Result)
+        Dim form = Regex.Matches(page, "name=""(__\w+)"" id=""__\w+"" value=""([^""]*)""").Cast(Of Match)().ToDictionary(Function(m) m.Groups(1).Value, Function(m) m.Groups(2).Value)
+        form("__EVENTTARGET") = "ctl00$DoctorContentPlaceHolder$BtntempLoadHome"
+        form("ctl00$DoctorContentPlaceHolder$hdnNSCode") = "HAEM"
+        Dim back As String = Html(c.PostAsync(PageUrl, New FormUrlEncodedContent(form)).Result)
+        Assert.Equal("HAEM", CheckedGroups(back))
+        Assert.Contains("LoadDocHome();", back)
+    End Sub
+End Class
