@@ -1,12 +1,14 @@
 #!/usr/bin/env bash
 # The test command: builds src/ and tests/ and runs the tests against this checkout's own MariaDB
-# and the SMS gateway stand-in.
+# and the SMS gateway stand-in, and, for the tests over HTTP, the site (scripts/site.sh).
 set -euo pipefail
 cd "$(dirname "$0")/.."
 . scripts/db.sh
 trap stop_db EXIT
 . scripts/sms.sh
-trap 'stop_sms; stop_db' EXIT
+. scripts/site.sh
+trap 'stop_site; stop_sms; stop_db' EXIT
+start_site
 set +e
 dotnet test tests/Tests.vbproj "$@" | tee "$DB_DIR/test.log"
 rc=${PIPESTATUS[0]}
