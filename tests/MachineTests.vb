@@ -1,17 +1,8 @@
-Imports System.Configuration
-Imports MySqlConnector
-
 ''' <summary>
 ''' Machine-interface values (one test, a group) and formula results, on the seed bills B03xx.
 ''' </summary>
 Public Class MachineTests
 
-    Private Shared Function Db(ByVal sql As String) As String
-        Using conn As New MySqlConnection(ConfigurationManager.ConnectionStrings("LabDb").ConnectionString)
-            conn.Open()
-            Return Convert.ToString(New MySqlCommand(sql, conn).ExecuteScalar())
-        End Using
-    End Function
 
     <Theory>
     <InlineData("HB01", "S0301", "N", "12.8", "13.9", "CAST(TSN_RESULT AS DOUBLE)")>

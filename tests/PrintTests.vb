@@ -1,6 +1,4 @@
-Imports System.Configuration
 Imports System.IO
-Imports MySqlConnector
 
 ''' <summary>
 ''' Print, mail, result-ready SMS and print blocks, on the bills B02xx of db/seed/3-print.sql.
@@ -32,11 +30,11 @@ Public Class PrintTests
     <InlineData("N", "N")>
     Public Sub ResultPrintMarksResultsPrintedOnlyWithPrintStatusRV(printStatusRV As String, printed As String)
         ResetDatabase()
-        Scalar("UPDATE LAB_PARAMETER SET LPC_PRINTSTATUSRV = @p0 WHERE MH_CODE = 'H01'", printStatusRV)
+        Db("UPDATE LAB_PARAMETER SET LPC_PRINTSTATUSRV = @p0 WHERE MH_CODE = 'H01'", printStatusRV)
         SignIn("U01")
         Assert.Equal("T", LR_ResultVerificationHome.ResultPrint(Param("BmcSlno", "B0201", "pdCode", "HB01,GLUC")))
-        Assert.Equal(printed, Scalar("SELECT TSC_PRINTED FROM TEST_RESULT WHERE BMC_SLNO = 'B0201' AND TSC_PDCODESUB = 'HB01'"))
-        Assert.Equal("B", Scalar("SELECT TSC_PRINTED FROM TEST_RESULT WHERE BMC_SLNO = 'B0201' AND TSC_PDCODESUB = 'GLUC'"))
+        Assert.Equal(printed, Db("SELECT TSC_PRINTED FROM TEST_RESULT WHERE BMC_SLNO = 'B0201' AND TSC_PDCODESUB = 'HB01'"))
+        Assert.Equal("B", Db("SELECT TSC_PRINTED FROM TEST_RESULT WHERE BMC_SLNO = 'B0201' AND TSC_PDCODESUB = 'GLUC'"))
     End Sub
 
     <Theory>
@@ -95,14 +93,14 @@ Public Class PrintTests
         Dim block = Param("Pd_CODE", "HB01", "BmcSlno", "B0201", "BmcCnt", "1", "testPD_CODE", "HB01", "PtNo", "P001", "chkAll", chkAll,
                           "Reason", "Haemolysed", "Mode", "B", "Dblveri", "N", "FromVerification", "Y")
         Assert.Equal("T", LR_ResultVerificationHome.SavePrintBlock(block))
-        Assert.Equal("B", Scalar("SELECT TSC_PRINTED FROM TEST_RESULT WHERE BMC_SLNO = 'B0201' AND TSC_PDCODESUB = 'HB01'"))
-        Assert.Equal(tests, CInt(Scalar("SELECT COUNT(*) FROM PRINT_BLOCK t JOIN TEST_RESULT r USING (BMC_SLNO, BMC_CNT, TSC_PDCODESUB)" &
+        Assert.Equal("B", Db("SELECT TSC_PRINTED FROM TEST_RESULT WHERE BMC_SLNO = 'B0201' AND TSC_PDCODESUB = 'HB01'"))
+        Assert.Equal(tests, CInt(Db("SELECT COUNT(*) FROM PRINT_BLOCK t JOIN TEST_RESULT r USING (BMC_SLNO, BMC_CNT, TSC_PDCODESUB)" &
                                         " WHERE BMC_SLNO = 'B0201' AND RBC_REASON = 'Haemolysed' AND US_CODE = 'U01' AND TSC_PRINTED = 'B'")))
         block("Mode") = "U"
         Assert.Equal("T", LR_ResultVerificationHome.SavePrintBlock(block))
-        Assert.Equal(If(chkAll = "Y", 0, 1), CInt(Scalar("SELECT COUNT(*) FROM PRINT_BLOCK WHERE BMC_SLNO = 'B0201'")))
-        Assert.Equal(If(chkAll = "Y", "N", "B"), Scalar("SELECT TSC_PRINTED FROM TEST_RESULT WHERE BMC_SLNO = 'B0201' AND TSC_PDCODESUB = 'GLUC'"))
-        Assert.Equal("N", Scalar("SELECT TSC_PRINTED FROM TEST_RESULT WHERE BMC_SLNO = 'B0201' AND TSC_PDCODESUB = 'HB01'"))
+        Assert.Equal(If(chkAll = "Y", 0, 1), CInt(Db("SELECT COUNT(*) FROM PRINT_BLOCK WHERE BMC_SLNO = 'B0201'")))
+        Assert.Equal(If(chkAll = "Y", "N", "B"), Db("SELECT TSC_PRINTED FROM TEST_RESULT WHERE BMC_SLNO = 'B0201' AND TSC_PDCODESUB = 'GLUC'"))
+        Assert.Equal("N", Db("SELECT TSC_PRINTED FROM TEST_RESULT WHERE BMC_SLNO = 'B0201' AND TSC_PDCODESUB = 'HB01'"))
     End Sub
 
     Private Function PrintedTests() As String()
@@ -113,17 +111,5 @@ Public Class PrintTests
     Private Function SmsLines() As String()
         Dim file As String = Environment.GetEnvironmentVariable("SMS_LOG")
         Return If(IO.File.Exists(file), IO.File.ReadAllLines(file), New String() {})
-    End Function
-
-    Private Function Scalar(ByVal sql As String, ByVal ParamArray args() As Object) As Object
-        Using conn As New MySqlConnection(ConfigurationManager.ConnectionStrings("LabDb").ConnectionString)
-            conn.Open()
-            Using cmd As New MySqlCommand(sql, conn)
-                For i As Integer = 0 To args.Length - 1
-                    cmd.Parameters.AddWithValue("@p" & i, args(i))
-                Next
-                Return cmd.ExecuteScalar()
-            End Using
-        End Using
     End Function
 End Class

@@ -1,8 +1,6 @@
-Imports System.Configuration
 Imports System.Net
 Imports System.Net.Http
 Imports System.Text.RegularExpressions
-Imports MySqlConnector
 
 ''' <summary>
 ''' The page opened over HTTP, on the site that scripts/test.sh starts on 127.0.0.1:8080.
@@ -44,15 +42,6 @@ Public Class SiteTests
         Return String.Join(",", Regex.Matches(page, "<li data-Nscode=(\w+)><a[^>]*><input type='checkbox'\s+checked").Cast(Of Match)().Select(Function(m) m.Groups(1).Value))
     End Function
 
-    Private Sub SetLabParameters(ByVal serviceNoSearch As String, ByVal showCancelReason As String)
-        Using conn As New MySqlConnection(ConfigurationManager.ConnectionStrings("LabDb").ConnectionString)
-            conn.Open()
-            Dim cmd As New MySqlCommand("UPDATE LAB_PARAMETER SET LPC_ENABLESRVCENOSEARCH = @p0, LPC_SHOWCANCELREASON = @p1 WHERE MH_CODE = 'H01'", conn)
-            cmd.Parameters.AddWithValue("@p0", serviceNoSearch)
-            cmd.Parameters.AddWithValue("@p1", showCancelReason)
-            cmd.ExecuteNonQuery()
-        End Using
-    End Sub
 
     <Fact>
     Public Sub SignedInPageShowsTheLabsDatesListsAndRights()
@@ -74,7 +63,7 @@ Public Class SiteTests
     Public Sub WhatTheLabOrTheUserDoesNotEnableIsLeftOut()
         ResetDatabase()
         Try
-            SetLabParameters("N", "N")
+            Db("UPDATE LAB_PARAMETER SET LPC_ENABLESRVCENOSEARCH = 'N', LPC_SHOWCANCELREASON = 'N' WHERE MH_CODE = 'H01'")
             Dim page As String = Html(Client("U02").GetAsync(PageUrl).Result)
             Assert.Equal("BW,PW,PN,SW,WW", Options(page, "cmbWiseSelection"))
             Assert.Equal("", Options(page, "ddlCancelreason"))

@@ -53,6 +53,21 @@ Public Module TestSupport
         End Using
     End Sub
 
+    ''' <summary>
+    ''' Runs SQL on the test database (values as @p0, @p1, ...) and gives the first column of the first row as text.
+    ''' </summary>
+    Public Function Db(ByVal sql As String, ByVal ParamArray args() As Object) As String
+        Using conn As New MySqlConnection(ConfigurationManager.ConnectionStrings("LabDb").ConnectionString)
+            conn.Open()
+            Using cmd As New MySqlCommand(sql, conn)
+                For i As Integer = 0 To args.Length - 1
+                    cmd.Parameters.AddWithValue("@p" & i, args(i))
+                Next
+                Return Convert.ToString(cmd.ExecuteScalar())
+            End Using
+        End Using
+    End Function
+
     Public Function Param(ByVal ParamArray pairs() As String) As Dictionary(Of String, String)
         Dim d As New Dictionary(Of String, String)
         For i As Integer = 0 To pairs.Length - 1 Step 2

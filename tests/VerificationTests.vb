@@ -1,6 +1,3 @@
-Imports System.Configuration
-Imports MySqlConnector
-
 ''' <summary>
 ''' The result list and its verification: DrawResult, one test, all tests of a bill, the preliminary check, a group.
 ''' </summary>
@@ -39,17 +36,6 @@ Public Class VerificationTests
                      "ProvResult", provResult, "PgCode", "HAEM,BIOC,SERO,", "BmcCnt", "")
     End Function
 
-    Private Shared Function Db(sql As String, ParamArray args() As Object) As String
-        Using conn As New MySqlConnection(ConfigurationManager.ConnectionStrings("LabDb").ConnectionString)
-            conn.Open()
-            Using cmd As New MySqlCommand(sql, conn)
-                For i As Integer = 0 To args.Length - 1
-                    cmd.Parameters.AddWithValue("@p" & i, args(i))
-                Next
-                Return Convert.ToString(cmd.ExecuteScalar())
-            End Using
-        End Using
-    End Function
 
     ' The statuses of the bill's tests: "HB01=N,WBCC=Y,...".
     Private Shared Function Statuses(bmcSlno As String) As String
