@@ -3,7 +3,6 @@
 ''' </summary>
 Public Class MachineTests
 
-
     <Theory>
     <InlineData("HB01", "S0301", "N", "12.8", "13.9", "CAST(TSN_RESULT AS DOUBLE)")>
     <InlineData("HBSA", "S0302", "C", "Non Reactive", "Reactive", "TSC_RESULT")>

@@ -1,6 +1,6 @@
 // Client script of ResultVerificationHome.aspx: the functions the server code calls and the handlers of what the page
 // and its page methods draw. Mono renders server controls' ids as ctl00_DoctorContentPlaceHolder_<id>: they are
-// selected with [id$=<id>]. The page sits in an UpdatePanel, so handlers are bound on the document.
+// selected with Ctl(<id>) ([id$=_<id>]). The page sits in an UpdatePanel, so handlers are bound on the document.
 
 // Calls a page method: POST ResultVerificationHome.aspx/<name> with {"paramData": {...}}, or with args (the method's
 // own parameters) when given; done gets the answer's d.
@@ -13,27 +13,27 @@ function PageMethod(name, paramData, done, args) {
     });
 }
 
-function Checked(id) {
-    return $('[id$=' + id + ']').prop('checked') ? 'Y' : 'N';
-}
-
 function Ctl(id) {
     return $('[id$=_' + id + ']');
 }
 
+function Checked(id) {
+    return Ctl(id).prop('checked') ? 'Y' : 'N';
+}
+
 // The procedure groups chosen with the chooser's OK (hdnNSCode), else those ticked in the chooser.
 function Groups() {
-    return Ctl('hdnNSCode').val() || $('[id$=divNurseStationSel] li').filter(function () { return $(this).find('input').prop('checked'); })
+    return Ctl('hdnNSCode').val() || Ctl('divNurseStationSel').find('li').filter(function () { return $(this).find('input').prop('checked'); })
         .map(function () { return $(this).attr('data-nscode'); }).get().join(',');
 }
 
 // The results of the chosen procedure groups (and of the bill, patient or sample typed in) into the results area.
 function LoadDocHome() {
-    var wise = $('[id$=cmbWiseSelection]').val(), id = $.trim($('[id$=txtID]').val());
+    var wise = Ctl('cmbWiseSelection').val(), id = $.trim(Ctl('txtID').val());
     PageMethod('DrawResult', {
         pg_Code: Groups(), BillNo: wise == 'BW' ? id : '', Pt_No: wise == 'PW' ? id : '', SampNo: wise == 'SW' ? id : '',
-        InterfaceResult: $('[id$=interfacedtest]').val(), DblVeri: Checked('chkDoubleVeri'), ProResult: Checked('chkProresult'),
-        Addendum: Checked('chkAddendum'), HeadID: '', smsparam: $('[id$=hdnSMSParam]').val(), digitalbill: $('[id$=hdnDigitalBill]').val()
+        InterfaceResult: Ctl('interfacedtest').val(), DblVeri: Checked('chkDoubleVeri'), ProResult: Checked('chkProresult'),
+        Addendum: Checked('chkAddendum'), HeadID: '', smsparam: Ctl('hdnSMSParam').val(), digitalbill: Ctl('hdnDigitalBill').val()
     }, function (html) {
         $('#divResult').html(html || 'No results found');
         // DrawResult numbers the technician boxes per procedure: one id each, for InsertTechnicians.
@@ -60,7 +60,7 @@ function Box(html) {
 
 // After a postback: the search type the page was opened with.
 function setcmbsel() {
-    $('[id$=cmbWiseSelection]').val($('[id$=hidSearchParam]').val());
+    Ctl('cmbWiseSelection').val(Ctl('hidSearchParam').val());
 }
 
 function GetBIllNumber(txt) {
@@ -94,23 +94,23 @@ function SelectAllTest(chk) {
 }
 
 function InsertDoctor(name, code) {
-    $('[id$=txtDoctor]').val(name);
-    $('[id$=hidDocCode]').val(code);
+    Ctl('txtDoctor').val(name);
+    Ctl('hidDocCode').val(code);
 }
 
 function InsertLabTest(name, code) {
-    $('[id$=txtTestName]').val(name);
-    $('[id$=hidTestCode]').val(code);
+    Ctl('txtTestName').val(name);
+    Ctl('hidTestCode').val(code);
 }
 
 function InsertInsCompany(name, code, type) {
-    $('[id$=txtInsu]').val(name);
-    $('[id$=hidInsCode]').val(code);
+    Ctl('txtInsu').val(name);
+    Ctl('hidInsCode').val(code);
 }
 
 function InsertCustomer(name, code) {
-    $('[id$=txtCust]').val(name);
-    $('[id$=hidCustCode]').val(code);
+    Ctl('txtCust').val(name);
+    Ctl('hidCustCode').val(code);
 }
 
 function InsertTechnicians(name, code, ctrl) {
@@ -148,9 +148,9 @@ $(document).on('click', '#imgAdvSearch', function () { $('#divAdvSearch').toggle
 $(document).on('click', '.DialogClose', function () { $(this).closest('.Dialog').hide(); });
 
 // Procedure groups: the chooser, its OK posts the chosen codes back (BtntempLoadHome), which reloads the results.
-$(document).on('click', '#btnProcedureGroups', function () { $('[id$=divNurseStationSel]').toggle(); });
-$(document).on('click', '#btnNurseClose, #imgNurseClose', function () { $('[id$=divNurseStationSel]').hide(); });
-$(document).on('click', '#ChkAll', function () { $('[id$=divNurseStationSel] li input').prop('checked', this.checked); });
+$(document).on('click', '#btnProcedureGroups', function () { Ctl('divNurseStationSel').toggle(); });
+$(document).on('click', '#btnNurseClose, #imgNurseClose', function () { Ctl('divNurseStationSel').hide(); });
+$(document).on('click', '#ChkAll', function () { Ctl('divNurseStationSel').find('li input').prop('checked', this.checked); });
 $(document).on('click', '#btnNurseOk', function () {
     Ctl('hdnNSCode').val('');  // so that Groups() reads the chooser
     Ctl('hdnNSCode').val(Groups());
