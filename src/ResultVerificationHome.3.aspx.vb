@@ -181,7 +181,7 @@ Partial Public Class LR_ResultVerificationHome
                     If CDbl(row("BDN_REFUNDAMT")) > 0 Then
                         PartialrefundImg = "<img src='../LabResult/img/PartialRefund.png' style='float:right;'  title='Partial Refund Indication' />"
                     End If
-                    If row("PDC_GROUP") = "Y" And dt.Select("pd_code='" & row("PD_CODE") & "' and TSC_ENTERED='J'").Count > 0 Then
+                    If row("PDC_GROUP") = "Y" And dt.Select("pd_code='" & row("PD_CODE") & "' and bmc_slno='" & row("bmc_slno") & "' and TSC_ENTERED='J'").Count > 0 Then
                         strGrouping = "<td colspan='2' style='background-color: white;white-space: pre-wrap;'><span style='color: #39257b;vertical-align: -webkit-baseline-middle;'>Edit Group Result</span><img title='Edit Group Result' data-GroupProcedure='" & row("MainProcedure") & "' data-bmcSlno='" & row("bmc_slno") & "'  data-PdCode='" & row("PD_CODE") & "' data-bm_no='" & row("bm_no") & "' style='margin-top: -10px;height: 15px;float: right;margin-right: 3px;' src='../img/Tool-Edit.png' class='NewButton imgMechineGroupEdit' /></td>"
                     End If
 
@@ -195,7 +195,7 @@ Partial Public Class LR_ResultVerificationHome
                     sbTable.Append("<tr><td style='background-color: white ! important;height: 25px;' colspan='11'><span class='SpanStyle' style='position:relative;float:left;'><span style='color: #A97D00;'>Main Procedure : </span>" & dt.Select("pd_code='" & row("PD_CODE") & "'").CopyToDataTable.Rows(0)("MainProcedure") & PartialrefundImg & "</span><label class='LblSave Info' style='margin-left: 8%;font-weight: bold;'></label></td><td style='background-color: white ! important;'>" & strGroup & "</td><td style='background-color: white ! important;' ></td ><td style='background-color: white;'></td>" & strGrouping & "</tr>")
                     Dim iIndex As Integer = 0
 
-                    For Each dr As DataRow In dt.Select("pd_code='" & row("PD_CODE") & "' and bmc_cnt='" & row("bmc_cnt") & "'", "tgn_no asc")
+                    For Each dr As DataRow In dt.Select("pd_code='" & row("PD_CODE") & "' and bmc_cnt='" & row("bmc_cnt") & "' and bmc_slno='" & row("bmc_slno") & "'", "tgn_no asc")
                         iIndex += 1
                         Dim strForm = ""
                         Dim strType As String = "C"

@@ -73,6 +73,21 @@ Public Class VerificationTests
         Assert.Contains("data-PdCode='LIPD' data-bm_no='BL-1101' data-bmccnt='6' alt='Verify all procedures under this group'", html)
     End Sub
 
+    <Fact>
+    Public Sub DrawResultListsUnderEachBillOnlyItsOwnTests()
+        SignIn("U01")
+        Dim p As Dictionary(Of String, String) = ListParams("", "")
+        p("Pt_No") = "P003"                                   ' B0302 and B0305: the lipid profile on line 1 of both
+        Dim sections() As String = LR_ResultVerificationHome.DrawResult(p).Split({"Main Procedure : "}, StringSplitOptions.None).Skip(1).ToArray()
+        Assert.Equal({"B0302", "B0305"}, sections.Select(Function(s) s.Split({"data-bmcSlno='"}, StringSplitOptions.None)(1).Substring(0, 5)).OrderBy(Function(b) b))
+        For Each section As String In sections
+            Dim bill As String = section.Split({"data-bmcSlno='"}, StringSplitOptions.None)(1).Substring(0, 5)
+            Assert.All(Rows(section), Sub(r) Assert.Contains("data-bmcslno='" & bill & "'", r))
+            Assert.Equal(If(bill = "B0302", 4, 3), Rows(section).Length)
+            Assert.Equal(bill = "B0302", section.Contains("Edit Group Result"))   ' only B0302's tests wait for machine values
+        Next
+    End Sub
+
     <Theory>
     <InlineData("U01", "BL-1101", "", "HB01", 9, "value='Y'>Checked Ok|value='W'>Result Cancelled|value='X'>Sample Cancelled|data-proResult='P'", "<input type='text'  disabled")>
     <InlineData("U02", "BL-1101", "", "HB01", 9, "value='Y'>Checked Ok|data-proResult='N'|<input type='text'  disabled", "value='W'|value='X'")>
