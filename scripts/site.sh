@@ -1,6 +1,6 @@
 #!/usr/bin/env bash
-# Sourced by start.sh and test.sh (after db.sh): builds the site folder site/ (bin/ with App.dll, the sign-in
-# stand-in and their libraries; js/ with jQuery from npm) and serves it on http://127.0.0.1:8080 with
+# Sourced by start.sh and test.sh (after db.sh): builds the site folder site/ (bin/ with App.dll, the sign-in and
+# result report stand-ins and their libraries; js/ with jQuery from npm) and serves it on http://127.0.0.1:8080 with
 # fastcgi-mono-server4 behind nginx (configuration, socket, pids and logs under .db/).
 # start_site sets SITE_STARTED=1 when it started them, so that stop_site stops only what it started.
 SITE_DIR=$PWD/site
@@ -8,7 +8,8 @@ SITE_STARTED=0
 start_site() {
   dotnet build -nologo -v q src/App.vbproj
   dotnet build -nologo -v q stubs/SignIn/SignIn.vbproj
-  cp src/bin/Debug/net461/*.dll stubs/SignIn/bin/Debug/net461/SignIn.dll "$SITE_DIR/bin/"
+  dotnet build -nologo -v q stubs/ResultReport/ResultReport.vbproj
+  cp src/bin/Debug/net461/*.dll stubs/SignIn/bin/Debug/net461/SignIn.dll stubs/ResultReport/bin/Debug/net461/ResultReport.dll "$SITE_DIR/bin/"
   [ -d node_modules/jquery ] || npm ci --no-audit --no-fund >/dev/null
   mkdir -p "$SITE_DIR/js" && cp node_modules/jquery/dist/jquery.min.js "$SITE_DIR/js/"
   if ! curl -s -o /dev/null http://127.0.0.1:8080/; then

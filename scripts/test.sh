@@ -1,13 +1,14 @@
 #!/usr/bin/env bash
-# The test command: builds src/ and tests/ and runs the tests against this checkout's own MariaDB
-# and the SMS gateway stand-in, and, for the tests over HTTP, the site (scripts/site.sh).
+# The test command: builds src/ and tests/ and runs the tests against this checkout's own MariaDB,
+# the SMS gateway stand-in and the SMTP server, and, for the tests over HTTP, the site (scripts/site.sh).
 set -euo pipefail
 cd "$(dirname "$0")/.."
 . scripts/db.sh
 trap stop_db EXIT
 . scripts/sms.sh
+. scripts/mail.sh
 . scripts/site.sh
-trap 'stop_site; stop_sms; stop_db' EXIT
+trap 'stop_site; stop_mail; stop_sms; stop_db' EXIT
 start_site
 set +e
 dotnet test tests/Tests.vbproj "$@" | tee "$DB_DIR/test.log"

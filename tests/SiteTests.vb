@@ -8,6 +8,7 @@ Imports System.Text.RegularExpressions
 Public Class SiteTests
     Private Const Site As String = "http://127.0.0.1:8080"
     Private Const PageUrl As String = Site & "/LabResult/ResultVerificationHome.aspx"
+    Private Const ReportUrl As String = Site & "/LabResult/ResultPrintPreview.aspx"
 
     ''' <summary>
     ''' A client with its own cookies, signed in as the seed user through the sign-in stand-in (none when Nothing).
@@ -33,6 +34,12 @@ Public Class SiteTests
     Private Function Options(ByVal page As String, ByVal id As String) As String
         Dim sel As String = Regex.Match(page, "id=""ctl00_DoctorContentPlaceHolder_" & id & """[^>]*>(.*?)</select>", RegexOptions.Singleline).Groups(1).Value
         Return String.Join(",", Regex.Matches(sel, "value=""([^""]*)""").Cast(Of Match)().Select(Function(m) m.Groups(1).Value))
+    End Function
+
+    ' A page method called as the client script calls it; its answer d.
+    Private Function PageMethod(ByVal c As HttpClient, ByVal name As String, ByVal paramData As String) As String
+        Dim answer As String = Html(c.PostAsync(PageUrl & "/" & name, New StringContent("{""paramData"":" & paramData & "}", Text.Encoding.UTF8, "application/json")).Result)
+        Return New Script.Serialization.JavaScriptSerializer().Deserialize(Of Dictionary(Of String, String))(answer)("d")
     End Function
 
     ''' <summary>
@@ -90,5 +97,40 @@ Public Class SiteTests
         Dim back As String = Html(c.PostAsync(PageUrl, New FormUrlEncodedContent(form)).Result)
         Assert.Equal("HAEM", CheckedGroups(back))
         Assert.Contains("LoadDocHome();", back)
+    End Sub
+
+    <Fact>
+    Public Sub PrintOpensTheReportOfTheVerifiedResults()
+        ResetDatabase()
+        Dim c As HttpClient = Client("U01")
+        Assert.Equal("T", PageMethod(c, "ResultPrint", "{""BmcSlno"":""B0201"",""pdCode"":""HB01,WBCC,GLUC,HBSA,WIDL""}"))
+        Dim report As String = Html(c.GetAsync(ReportUrl & "?Mode=P").Result)
+        Assert.Contains("Bill#: <b>BL-2001</b>", report)
+        Assert.Contains("<td>Haemoglobin</td><td>14.1</td><td>g/dL</td>", report)
+        Assert.Contains("<td>HBsAg</td><td>Non Reactive</td>", report)
+        Assert.DoesNotContain("Glucose", report)                                      ' print blocked
+    End Sub
+
+    <Fact>
+    Public Sub SendMailLeavesTheReportInAMailToThePatient()
+        ResetDatabase()
+        Dim c As HttpClient = Client("U01")
+        Assert.Contains("data-emailid='john.mathew@example.com'", PageMethod(c, "ResultMail", "{""ptNo"":""P001"",""BmcSlno"":""B0201"",""bmNo"":""BL-2001""}"))
+        Dim box As String = IO.Path.Combine(Environment.GetEnvironmentVariable("MAIL_DIR"), "new")
+        Dim before As String() = If(IO.Directory.Exists(box), IO.Directory.GetFiles(box), New String() {})
+        Assert.Equal("T", Html(c.GetAsync(ReportUrl & "?Mode=M&Email=john.mathew%40example.com").Result))
+        Dim mail As String = IO.File.ReadAllText(IO.Directory.GetFiles(box).Except(before).Single())
+        Assert.Contains("To: john.mathew@example.com", mail)
+        Assert.Contains("<td>Haemoglobin</td><td>14.1</td>", mail)
+    End Sub
+
+    <Fact>
+    Public Sub TheSmsLinkOpensTheBillsResultsOnlyWithItsOwnSession()
+        Assert.Equal("T", PageMethod(Client("U01"), "SendSMSWhenLastLabResultVerified", "{""BmcSlno"":""B0202""}"))
+        Dim link As String = Regex.Match(IO.File.ReadAllLines(Environment.GetEnvironmentVariable("SMS_LOG")).Last(), "http://\S+").Value
+        Dim report As String = Html(Client(Nothing).GetAsync(link).Result)
+        Assert.Contains("Patient: <b>Mary Thomas</b>", report)
+        Assert.Contains("<td>Haemoglobin</td><td>12.8</td>", report)
+        Assert.Equal(HttpStatusCode.Forbidden, Client(Nothing).GetAsync(link.Replace("Session=", "Session=x")).Result.StatusCode)
     End Sub
 End Class

@@ -206,13 +206,13 @@ $(document).on('click', '.BtnCheckGroup, .BtnUnCheckGrop', function () {
     }, Done('Group'));
 });
 
-// Print, mail (there is no mail server here: Send just says it is done) and the result-ready SMS of the bill.
+// Print and mail through the result report (ResultPrintPreview.aspx), and the result-ready SMS of the bill.
 $(document).on('click', '.BtnPrintALL', function () {
     var p = { BmcSlno: $(this).attr('data-bmcslno'), pdSubCode: $(this).closest('td').attr('data-pdcode'), pdCode: $(this).closest('td').attr('data-pdcode') };
     PageMethod('CheckLabResultVerifiedAndPrinted', p, function (printed) {
         PageMethod('ResultPrint', p, function (d) {
-            alert((d == 'T' ? 'The verified results are ready to print' : d == 'N' ? 'No verified result to print' : 'Print failed') +
-                (printed == 'T' ? ' (some results were printed before)' : ''));
+            if (d == 'T') window.open('ResultPrintPreview.aspx?Mode=P');
+            else alert((d == 'N' ? 'No verified result to print' : 'Print failed') + (printed == 'T' ? ' (some results were printed before)' : ''));
             LoadDocHome();
         });
     });
@@ -222,7 +222,13 @@ $(document).on('click', '.BtnSendMail', function () {
         if (/^[WF] /.test(d)) ShowError('Mail', d.substring(2)); else Box(d);
     });
 });
-$(document).on('click', '#btnSend', function () { $('#DivSendingCompleted').show(); });
+$(document).on('click', '#btnSend', function () {
+    $('#DivSendingLoading').show();
+    $.ajax({ url: 'ResultPrintPreview.aspx?Mode=M&Email=' + encodeURIComponent($(this).attr('data-emailid')) })
+        .always(function () { $('#DivSendingLoading').hide(); })
+        .done(function (d) { if (d == 'T') $('#DivSendingCompleted').show(); else ShowError('Mail', d); })
+        .fail(function (x) { ShowError('Mail', x.responseText); });
+});
 $(document).on('click', '#btnCancel', function () { $('#divBox').hide(); });
 $(document).on('click', '.BtnSendSMS', function () {
     PageMethod('SendSMSWhenLastLabResultVerified', { BmcSlno: $(this).attr('data-bmcslno') }, function (d) {
