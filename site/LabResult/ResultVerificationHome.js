@@ -230,6 +230,11 @@ $(document).on('click', '#btnSend', function () {
         .fail(function (x) { ShowError('Mail', x.responseText); });
 });
 $(document).on('click', '#btnCancel', function () { $('#divBox').hide(); });
+$(document).on('click', '.BtnWhatsapp', function () {
+    var b = $(this);
+    window.open('https://wa.me/' + b.attr('data-mobno').replace(/\D/g, '') + '?text=' +
+        encodeURIComponent('Dear ' + b.attr('data-ptname') + ', your lab results of bill ' + b.attr('data-bmno') + ' are ready.'));
+});
 $(document).on('click', '.BtnSendSMS', function () {
     PageMethod('SendSMSWhenLastLabResultVerified', { BmcSlno: $(this).attr('data-bmcslno') }, function (d) {
         alert(d == 'T' ? 'Result-ready SMS sent' : d == 'F' ? 'SMS not sent: not every result of the bill is verified' : 'SMS failed');
@@ -312,8 +317,18 @@ $(document).on('click', '#outSideTest', function () {
     $(this).next().toggle().find('label').text($(this).closest('tr').attr('data-remark'));
 });
 
-// LabResultLoadHomeFormat 2: the results wait for a search.
+// Provisional and Double Verification are one mode at a time: Provisional only while Double Verification is off (or absent).
+function SetProvisional() {
+    var dblVeri = Checked('chkDoubleVeri') == 'Y';
+    Ctl('chkProresult').prop('disabled', dblVeri);
+    if (dblVeri) Ctl('chkProresult').prop('checked', false);
+}
+$(document).on('change', '[id$=_chkDoubleVeri]', SetProvisional);
+
+// LabResultLoadHomeFormat 2: the results wait for a search. After a partial postback the Provisional box is set again.
 $(function () {
+    SetProvisional();
+    if (window.Sys && Sys.WebForms) Sys.WebForms.PageRequestManager.getInstance().add_endRequest(SetProvisional);
     if (LoadParam != '2') LoadDocHome();
     else $('#divResult').text('Type a bill, patient ID or sample and search.');
 });
