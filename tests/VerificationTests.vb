@@ -79,9 +79,10 @@ Public Class VerificationTests
         Dim p As Dictionary(Of String, String) = ListParams("", "")
         p("Pt_No") = "P003"                                   ' B0302 and B0305: the lipid profile on line 1 of both
         Dim sections() As String = LR_ResultVerificationHome.DrawResult(p).Split({"Main Procedure : "}, StringSplitOptions.None).Skip(1).ToArray()
-        Assert.Equal({"B0302", "B0305"}, sections.Select(Function(s) s.Split({"data-bmcSlno='"}, StringSplitOptions.None)(1).Substring(0, 5)).OrderBy(Function(b) b))
+        Dim billOf = Function(section As String) section.Split({"data-bmcSlno='"}, StringSplitOptions.None)(1).Substring(0, 5)
+        Assert.Equal({"B0302", "B0305"}, sections.Select(billOf).OrderBy(Function(b) b))
         For Each section As String In sections
-            Dim bill As String = section.Split({"data-bmcSlno='"}, StringSplitOptions.None)(1).Substring(0, 5)
+            Dim bill As String = billOf(section)
             Assert.All(Rows(section), Sub(r) Assert.Contains("data-bmcslno='" & bill & "'", r))
             Assert.Equal(If(bill = "B0302", 4, 3), Rows(section).Length)
             Assert.Equal(bill = "B0302", section.Contains("Edit Group Result"))   ' only B0302's tests wait for machine values
