@@ -149,8 +149,8 @@ CREATE TABLE TEST_RESULT (
     TSC_RESULTSYMBOL VARCHAR(10) NULL,
     TSC_UNITS VARCHAR(20) NULL,
     TSC_NORMAL VARCHAR(200) NULL,                    -- character normal value
-    TSN_FROM_NORM DECIMAL(14, 4) NULL DEFAULT 0,     -- numeric normal range; 0 to 0: none (DrawResult compares
-    TSN_TO_NORM DECIMAL(14, 4) NULL DEFAULT 0,       -- it with a numeric result, so it is never NULL there)
+    TSN_FROM_NORM DECIMAL(14, 4) NULL DEFAULT 0,     -- numeric normal range; 0 to 0 or NULL: none
+    TSN_TO_NORM DECIMAL(14, 4) NULL DEFAULT 0,
     TSC_ABNORMAL CHAR(1) NOT NULL DEFAULT 'N',
     TSC_PANIC CHAR(1) NOT NULL DEFAULT 'N',
     TSC_TESTOUTSIDE CHAR(1) NOT NULL DEFAULT 'N',

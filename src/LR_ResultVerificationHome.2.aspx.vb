@@ -113,11 +113,11 @@ Partial Class LR_ResultVerificationHome
 
             sb.Append("<tr>")
             sb.Append("<td style='width:30%' >Patient Name:</td>")
-            sb.Append("<td style='width:70%'><b style=''>" & patName & "</b></td>")
+            sb.Append("<td style='width:70%'><b style=''>" & HttpUtility.HtmlEncode(patName) & "</b></td>")
             sb.Append("</tr>")
             sb.Append("<tr>")
             sb.Append("<td style='width:30%'>Patient ID:</td>")
-            sb.Append("<td style='width:70%'><b style=''>" & PtId & "</b></td>")
+            sb.Append("<td style='width:70%'><b style=''>" & HttpUtility.HtmlEncode(PtId) & "</b></td>")
             sb.Append("</tr>")
             sb.Append("<tr>")
             sb.Append("<td style='width:30%'>Email:</td>")
@@ -125,7 +125,7 @@ Partial Class LR_ResultVerificationHome
             sb.Append("</tr>")
             sb.Append("<tr>")
             sb.Append("<td style='width:30%'>Bill#:</td>")
-            sb.Append("<td><b style=''>" & paramData("bmNo").Trim() & "</b></td>")
+            sb.Append("<td><b style=''>" & HttpUtility.HtmlEncode(paramData("bmNo").Trim()) & "</b></td>")
             sb.Append("</tr>")
 
             sb.Append("</table>")
@@ -136,6 +136,8 @@ Partial Class LR_ResultVerificationHome
             sb.Append("</div>")
             Return sb.ToString()
         Catch ex As Exception
+            Dim objProblogfile As New GenFunction()
+            objProblogfile.AddToLogFile("Method : " & System.Reflection.MethodBase.GetCurrentMethod().Name & " , Exception: " & ex.Message & " Exception Path : " & HttpContext.Current.Request.RawUrl, ex, "", "")
             Return "F Failed to process mail" '--msg
         End Try
 

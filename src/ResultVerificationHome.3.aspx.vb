@@ -160,7 +160,7 @@ Partial Public Class LR_ResultVerificationHome
                     sbTable.Append("&nbsp;<img src='../LabResult/img/LBSMS.png'  alt='Mail Result' style='height: 15px;top: 2px;padding:2px;' class='BtnSendSMS NewButton' data-Ptno='" & headBill.Rows(0)("pt_no") & "' data-BmNo='" & headBill.Rows(0)("bm_no") & "'  data-Bmcslno='" & headBill.Rows(0)("bmc_slno") & "'  data-pdcode='" & strPDCode1 & "' title='Send Result Ready SMS' />")
                 End If
                 If paramData.Item("digitalbill") = "Y" Then
-                    sbTable.Append("&nbsp;<img src='../img/Whatsapp.png'  alt='Whatsapp' style='height: 15px;top: 2px;padding:2px;' class='BtnWhatsapp NewButton' data-Ptno='" & headBill.Rows(0)("pt_no") & "' data-BmNo='" & headBill.Rows(0)("bm_no") & "'  data-Bmcslno='" & headBill.Rows(0)("bmc_slno") & "'  data-pdcode='" & strPDCode1 & "' data-mobno='" & dt.Rows(0)("BMC_MOBILENO").ToString & "' data-ptname='" & dt.Rows(0)("ptc_name").ToString & "' title='Whatsapp Result' />")
+                    sbTable.Append("&nbsp;<img src='../img/Whatsapp.png'  alt='Whatsapp' style='height: 15px;top: 2px;padding:2px;' class='BtnWhatsapp NewButton' data-Ptno='" & headBill.Rows(0)("pt_no") & "' data-BmNo='" & headBill.Rows(0)("bm_no") & "'  data-Bmcslno='" & headBill.Rows(0)("bmc_slno") & "'  data-pdcode='" & strPDCode1 & "' data-mobno='" & dt.Rows(0)("BMC_MOBILENO").ToString & "' data-ptname='" & HttpUtility.HtmlEncode(dt.Rows(0)("ptc_name").ToString) & "' title='Whatsapp Result' />")
 
                 End If
                 sbTable.AppendLine("</td>")
@@ -182,7 +182,7 @@ Partial Public Class LR_ResultVerificationHome
                         PartialrefundImg = "<img src='../LabResult/img/PartialRefund.png' style='float:right;'  title='Partial Refund Indication' />"
                     End If
                     If row("PDC_GROUP") = "Y" And dt.Select("pd_code='" & row("PD_CODE") & "' and bmc_slno='" & row("bmc_slno") & "' and TSC_ENTERED='J'").Count > 0 Then
-                        strGrouping = "<td colspan='2' style='background-color: white;white-space: pre-wrap;'><span style='color: #39257b;vertical-align: -webkit-baseline-middle;'>Edit Group Result</span><img title='Edit Group Result' data-GroupProcedure='" & row("MainProcedure") & "' data-bmcSlno='" & row("bmc_slno") & "'  data-PdCode='" & row("PD_CODE") & "' data-bm_no='" & row("bm_no") & "' style='margin-top: -10px;height: 15px;float: right;margin-right: 3px;' src='../img/Tool-Edit.png' class='NewButton imgMechineGroupEdit' /></td>"
+                        strGrouping = "<td colspan='2' style='background-color: white;white-space: pre-wrap;'><span style='color: #39257b;vertical-align: -webkit-baseline-middle;'>Edit Group Result</span><img title='Edit Group Result' data-GroupProcedure='" & HttpUtility.HtmlEncode(row("MainProcedure")) & "' data-bmcSlno='" & row("bmc_slno") & "'  data-PdCode='" & row("PD_CODE") & "' data-bm_no='" & row("bm_no") & "' style='margin-top: -10px;height: 15px;float: right;margin-right: 3px;' src='../img/Tool-Edit.png' class='NewButton imgMechineGroupEdit' /></td>"
                     End If
 
                     Dim strGroup = ""
@@ -192,7 +192,7 @@ Partial Public Class LR_ResultVerificationHome
 
                     End If
 
-                    sbTable.Append("<tr><td style='background-color: white ! important;height: 25px;' colspan='11'><span class='SpanStyle' style='position:relative;float:left;'><span style='color: #A97D00;'>Main Procedure : </span>" & dt.Select("pd_code='" & row("PD_CODE") & "'").CopyToDataTable.Rows(0)("MainProcedure") & PartialrefundImg & "</span><label class='LblSave Info' style='margin-left: 8%;font-weight: bold;'></label></td><td style='background-color: white ! important;'>" & strGroup & "</td><td style='background-color: white ! important;' ></td ><td style='background-color: white;'></td>" & strGrouping & "</tr>")
+                    sbTable.Append("<tr><td style='background-color: white ! important;height: 25px;' colspan='11'><span class='SpanStyle' style='position:relative;float:left;'><span style='color: #A97D00;'>Main Procedure : </span>" & HttpUtility.HtmlEncode(dt.Select("pd_code='" & row("PD_CODE") & "'").CopyToDataTable.Rows(0)("MainProcedure")) & PartialrefundImg & "</span><label class='LblSave Info' style='margin-left: 8%;font-weight: bold;'></label></td><td style='background-color: white ! important;'>" & strGroup & "</td><td style='background-color: white ! important;' ></td ><td style='background-color: white;'></td>" & strGrouping & "</tr>")
                     Dim iIndex As Integer = 0
 
                     For Each dr As DataRow In dt.Select("pd_code='" & row("PD_CODE") & "' and bmc_cnt='" & row("bmc_cnt") & "' and bmc_slno='" & row("bmc_slno") & "'", "tgn_no asc")
@@ -225,17 +225,17 @@ Partial Public Class LR_ResultVerificationHome
                         If dr("TSC_ENTERED") = "N" Then
                             checkAbsent = "Style = 'background-color: rgba(136, 63, 181, 0.30);'"
                         End If
-                        sbTable.Append("<tr class='ContentClass " & strEdit & "'  " & checkAbsent & " data-entered='" & dr("TSC_ENTERED") & "'  data-DblVeri='" & dr("PDC_DOUBLEVERIFICATION") & "'  data-Bmno='" & dr("bm_no") & "' data-ptno='" & dr("Pt_no") & "' data-TestDate='" & BMD_DATE & "'  data-BmdDate='" & CDate(dr("BMD_DATE")).ToString("dd/MM/yyyy hh:mm:ss tt", Globalization.CultureInfo.InvariantCulture) & "' data-pdcode='" & dr("Pd_Code") & "' data-test='" & dr("TSC_PDCODESUB") & "' data-type='" & dr("PDC_REPTYPE") & "' data-bmccnt='" & dr("BMC_CNT") & "' data-namemainproc='" & dr("pdc_desc") & "' data-bmcslno='" & dr("bmc_slno") & "'  data-SmcSlno='" & dr("smc_slno") & "' data-nametest='" & dr("testDesc") & "'  data-remark='" & dr("TESTOUTSIDEREMARKS") & "' data-smcslno='" & (If(Not IsDBNull(dr("SMC_SLNO")), dr("SMC_SLNO").ToString, "")) & "' data-pdcgroup='" & dr("PDC_GROUP") & "' data-pdcodemain='" & (If(Not IsDBNull(dr("TSC_MAIN_PDCODESUB")), dr("TSC_MAIN_PDCODESUB").ToString, "")) & "' >")
+                        sbTable.Append("<tr class='ContentClass " & strEdit & "'  " & checkAbsent & " data-entered='" & dr("TSC_ENTERED") & "'  data-DblVeri='" & dr("PDC_DOUBLEVERIFICATION") & "'  data-Bmno='" & dr("bm_no") & "' data-ptno='" & dr("Pt_no") & "' data-TestDate='" & BMD_DATE & "'  data-BmdDate='" & CDate(dr("BMD_DATE")).ToString("dd/MM/yyyy hh:mm:ss tt", Globalization.CultureInfo.InvariantCulture) & "' data-pdcode='" & dr("Pd_Code") & "' data-test='" & dr("TSC_PDCODESUB") & "' data-type='" & dr("PDC_REPTYPE") & "' data-bmccnt='" & dr("BMC_CNT") & "' data-namemainproc='" & HttpUtility.HtmlEncode(dr("pdc_desc")) & "' data-bmcslno='" & dr("bmc_slno") & "'  data-SmcSlno='" & dr("smc_slno") & "' data-nametest='" & HttpUtility.HtmlEncode(dr("testDesc")) & "'  data-remark='" & HttpUtility.HtmlEncode(dr("TESTOUTSIDEREMARKS")) & "' data-smcslno='" & (If(Not IsDBNull(dr("SMC_SLNO")), dr("SMC_SLNO").ToString, "")) & "' data-pdcgroup='" & dr("PDC_GROUP") & "' data-pdcodemain='" & (If(Not IsDBNull(dr("TSC_MAIN_PDCODESUB")), dr("TSC_MAIN_PDCODESUB").ToString, "")) & "' >")
                         Dim datasub = dr("Subprocedure")
                         Dim datasubTitle = dr("Subprocedure")
 
 
                         sbTable.Append("<td class='EnableSelection' >" & (If(Not IsDBNull(dr("SMC_SLNO")), dr("SMC_SLNO").ToString, "")) & "</td>")
-                        sbTable.Append("<td class='TextHidden' title='" & datasubTitle & "'>" & datasub & "</td>")
+                        sbTable.Append("<td class='TextHidden' title='" & HttpUtility.HtmlEncode(datasubTitle) & "'>" & HttpUtility.HtmlEncode(datasub) & "</td>")
                         Dim datatest = dr("testDesc")
                         Dim datatestTitle = dr("testDesc")
 
-                        sbTable.Append("<td class='EnableSelection TextHidden'  title='" & datatestTitle & "'>" & datatest & "</td>")
+                        sbTable.Append("<td class='EnableSelection TextHidden'  title='" & HttpUtility.HtmlEncode(datatestTitle) & "'>" & HttpUtility.HtmlEncode(datatest) & "</td>")
 
                         If strType = "C" Then
                             If IsDBNull(dr("TSC_RESULT")) = True Then
@@ -293,7 +293,7 @@ Partial Public Class LR_ResultVerificationHome
                         If dr("pdc_viewinchecking") = "Y" Then
                             If IsDBNull(dr("PDC_FORMULA")) = False And dr("PDC_NORMTYPE") = "N" Then
 
-                                strEditForm = "<img  src='../img/Formula.png' style='top: 2px;float:right;padding: 3px;'  data-Formula='" & dr("PDC_FORMULA") & "'   data-entered='" & dr("TSC_ENTERED") & "'   data-Bmno='" & dr("bm_no") & "' data-ptno='" & dr("Pt_no") & "' data-TestDate='" & BMD_DATE & "'  data-BmdDate='" & CDate(dr("BMD_DATE")).ToString("dd/MM/yyyy hh:mm:ss tt", Globalization.CultureInfo.InvariantCulture) & "' data-pdcode='" & dr("Pd_Code") & "' data-test='" & dr("TSC_PDCODESUB") & "' data-type='" & dr("PDC_REPTYPE") & "' data-bmccnt='" & dr("BMC_CNT") & "' data-namemainproc='" & dr("pdc_desc") & "' data-bmcslno='" & dr("bmc_slno") & "' data-SmcSlno='" & dr("smc_slno") & "' data-nametest='" & dr("testDesc") & "' alt='Calculate Formula ' class='btnFormulaCalculation NewButton' title='Calculate result with Formula-" & dr("PDC_FORMULA") & "'>"
+                                strEditForm = "<img  src='../img/Formula.png' style='top: 2px;float:right;padding: 3px;'  data-Formula='" & dr("PDC_FORMULA") & "'   data-entered='" & dr("TSC_ENTERED") & "'   data-Bmno='" & dr("bm_no") & "' data-ptno='" & dr("Pt_no") & "' data-TestDate='" & BMD_DATE & "'  data-BmdDate='" & CDate(dr("BMD_DATE")).ToString("dd/MM/yyyy hh:mm:ss tt", Globalization.CultureInfo.InvariantCulture) & "' data-pdcode='" & dr("Pd_Code") & "' data-test='" & dr("TSC_PDCODESUB") & "' data-type='" & dr("PDC_REPTYPE") & "' data-bmccnt='" & dr("BMC_CNT") & "' data-namemainproc='" & HttpUtility.HtmlEncode(dr("pdc_desc")) & "' data-bmcslno='" & dr("bmc_slno") & "' data-SmcSlno='" & dr("smc_slno") & "' data-nametest='" & HttpUtility.HtmlEncode(dr("testDesc")) & "' alt='Calculate Formula ' class='btnFormulaCalculation NewButton' title='Calculate result with Formula-" & dr("PDC_FORMULA") & "'>"
 
                             End If
                         End If
@@ -334,10 +334,10 @@ Partial Public Class LR_ResultVerificationHome
                         End If
 
                         If strType = "C" Then
-                            sbTable.Append("<td  title='Normal Range:&nbsp;" & SVn & "&nbsp;to&nbsp;" & sEn & "' style='line-height:20px;padding-left:20px;'>")
+                            sbTable.Append("<td  title='Normal Range:&nbsp;" & HttpUtility.HtmlEncode(dr("TSC_NORMAL")) & "' style='line-height:20px;padding-left:20px;'>")
 
                             If dr("PDC_NORMTYPE") = "N" Then
-                                If IsDBNull(dr("TSN_RESULT")) = False AndAlso (dr("TSN_FROM_NORM") <> 0 Or dr("TSN_TO_NORM") <> 0) Then
+                                If IsDBNull(dr("TSN_RESULT")) = False AndAlso (IIf(IsDBNull(dr("TSN_FROM_NORM")), 0, dr("TSN_FROM_NORM")) <> 0 Or IIf(IsDBNull(dr("TSN_TO_NORM")), 0, dr("TSN_TO_NORM")) <> 0) Then
 
 
                                     If IsDBNull(dr("TSN_FROM_NORM")) = False AndAlso dr("TSN_RESULT") < dr("TSN_FROM_NORM") Then
@@ -356,7 +356,7 @@ Partial Public Class LR_ResultVerificationHome
 
                             If dr("PDC_NORMTYPE") = "N" Then
 
-                                If IsDBNull(dr("TSN_RESULT")) = False AndAlso (dr("TSN_FROM_NORM") <> 0 Or dr("TSN_TO_NORM") <> 0) Then
+                                If IsDBNull(dr("TSN_RESULT")) = False AndAlso (IIf(IsDBNull(dr("TSN_FROM_NORM")), 0, dr("TSN_FROM_NORM")) <> 0 Or IIf(IsDBNull(dr("TSN_TO_NORM")), 0, dr("TSN_TO_NORM")) <> 0) Then
 
 
                                     If IsDBNull(dr("TSN_FROM_NORM")) = False AndAlso dr("TSN_RESULT") < dr("TSN_FROM_NORM") Then
@@ -393,7 +393,7 @@ Partial Public Class LR_ResultVerificationHome
                             If dasProcde.Rows.Count > 0 Then
                                 If IsDBNull(dasProcde.Rows(0)("REMARKS")) = False Then
                                     Dim strProceRem = StrConv(dasProcde.Rows(0)("REMARKS").ToString(), VbStrConv.ProperCase).ToString()
-                                    sbTable.Append("<td  title='Procedure Remarks'><img  src='../img/Procedure.png' id='btnproremarks' class='btnproremarks' style='top: 4px;float:right;'    data-nametest='" & dr("testDesc") & "' data-remarks='" & strProceRem & "'  title='Procedure Remarks'></td>")
+                                    sbTable.Append("<td  title='Procedure Remarks'><img  src='../img/Procedure.png' id='btnproremarks' class='btnproremarks' style='top: 4px;float:right;'    data-nametest='" & HttpUtility.HtmlEncode(dr("testDesc")) & "' data-remarks='" & HttpUtility.HtmlEncode(strProceRem) & "'  title='Procedure Remarks'></td>")
                                 Else
                                     sbTable.Append("<td ></td>")
                                 End If
@@ -406,7 +406,7 @@ Partial Public Class LR_ResultVerificationHome
                             sbTable.Append("<td ></td>")
                         End If
                         If IsDBNull(dr("TSC_ADVICE")) = False Then
-                            sbTable.Append("<td  title='Advice'><img  src='../Radiology/img/remarksIcon.png' id='btnadvice' class='btnadvice' style='top: 4px;float:right;'    data-Bmno='" & dr("bm_no") & "' data-pdcode='" & dr("Pd_Code") & "' data-test='" & dr("TSC_PDCODESUB") & "' data-bmcslno='" & dr("bmc_slno") & "' data-SmcSlno='" & dr("smc_slno") & "' data-nametest='" & dr("testDesc") & "' data-advice='" & dr("TSC_ADVICE") & "'  title='Advice'></td>")
+                            sbTable.Append("<td  title='Advice'><img  src='../Radiology/img/remarksIcon.png' id='btnadvice' class='btnadvice' style='top: 4px;float:right;'    data-Bmno='" & dr("bm_no") & "' data-pdcode='" & dr("Pd_Code") & "' data-test='" & dr("TSC_PDCODESUB") & "' data-bmcslno='" & dr("bmc_slno") & "' data-SmcSlno='" & dr("smc_slno") & "' data-nametest='" & HttpUtility.HtmlEncode(dr("testDesc")) & "' data-advice='" & HttpUtility.HtmlEncode(dr("TSC_ADVICE")) & "'  title='Advice'></td>")
                         Else
                             sbTable.Append("<td ></td>")
                         End If
@@ -431,7 +431,7 @@ Partial Public Class LR_ResultVerificationHome
                             strbtnEdit = "disabled='disabled'"
                         End If
 
-                        sbTable.Append("<td><input type='text'  " & strbtnEdit & " onfocus='this.select();'  class='txtLbDesc' id='txtLbDesc" & iIndex & "' style='width: 91%;'  data-ltCode='" & strlbCode.Trim & "' value='" & strLbDesc & "' /></td>")
+                        sbTable.Append("<td><input type='text'  " & strbtnEdit & " onfocus='this.select();'  class='txtLbDesc' id='txtLbDesc" & iIndex & "' style='width: 91%;'  data-ltCode='" & strlbCode.Trim & "' value='" & HttpUtility.HtmlEncode(strLbDesc) & "' /></td>")
 
                         sbTable.Append("<td><select style='width:110px;' id='SelectStatus' " & strDisEntered & " data-proResult='" & EditDisable & "' data-old='" & dr("TSC_CHECKED").ToString.Trim & "'  class='Select'>")
                         Dim iPERModi = 0
@@ -501,7 +501,7 @@ Partial Public Class LR_ResultVerificationHome
 
                             End If
                             If dr("TSC_MACHINERESULT") = "Y" Then
-                                sbTable.Append("<div  data-HeadId='" & paramData.Item("HeadID") & "'  data-TestName='" & dr("testDesc") & "'  data-PdCode='" & dr("PD_CODE") & "'    data-TestPdCode='" & dr("TSC_PDCODESUB") & "' data-BmcSlno='" & dr("BMC_SLNO") & "'  data-SmcSlno='" & dr("SMC_SLNO") & "'  title='Machine Result indication' class='MechineResult' style='background-color: rgb(255, 255, 255);    width: 15px;    padding-right: 4px;height: 10px;float: left;    margin-left: -1px;    margin-top: 0px;'><img src='Img/Mechine.png' style='height: 16px;margin-top: -8px;margin-left: 6px;width: 17px;' class='NewButton' title='Machine Result indication' /></div>")
+                                sbTable.Append("<div  data-HeadId='" & HttpUtility.HtmlEncode(paramData.Item("HeadID")) & "'  data-TestName='" & HttpUtility.HtmlEncode(dr("testDesc")) & "'  data-PdCode='" & dr("PD_CODE") & "'    data-TestPdCode='" & dr("TSC_PDCODESUB") & "' data-BmcSlno='" & dr("BMC_SLNO") & "'  data-SmcSlno='" & dr("SMC_SLNO") & "'  title='Machine Result indication' class='MechineResult' style='background-color: rgb(255, 255, 255);    width: 15px;    padding-right: 4px;height: 10px;float: left;    margin-left: -1px;    margin-top: 0px;'><img src='Img/Mechine.png' style='height: 16px;margin-top: -8px;margin-left: 6px;width: 17px;' class='NewButton' title='Machine Result indication' /></div>")
                             End If
                         End If
 
@@ -519,7 +519,7 @@ Partial Public Class LR_ResultVerificationHome
 
                             End If
                             sbTable.Append("<td><input style='margin-left: 31px;' " & checked & " type='checkbox' class='chkHide' />" & ResHid & "</td>")
-                            sbTable.Append("<td><img  src='../img/Edit.png' style='top: 2px;width:16px;" & strStyleforButton & "' data-test='" & dr("TSC_PDCODESUB") & "'  data-pgcode='" & dr("pg_code") & "'  data-entered='" & dr("TSC_ENTERED") & "'   data-Bmno='" & dr("bm_no") & "' data-ptno='" & dr("Pt_no") & "' data-TestDate='" & BMD_DATE & "'  data-BmdDate='" & CDate(dr("BMD_DATE")).ToString("dd/MM/yyyy hh:mm:ss tt", Globalization.CultureInfo.InvariantCulture) & "' data-pdcode='" & dr("Pd_Code") & "' data-test='" & dr("TSC_PDCODESUB") & "' data-type='" & dr("PDC_REPTYPE") & "' data-bmccnt='" & dr("BMC_CNT") & "' data-namemainproc='" & dr("pdc_desc") & "' data-bmcslno='" & dr("bmc_slno") & "' data-SmcSlno='" & dr("smc_slno") & "' data-nametest='" & dr("testDesc") & "' data-machineresult='" & dr("TSC_MACHINERESULT") & "' alt='Result Edit' class='btnresultEntry NewButton' title='Result Editing'></td>")
+                            sbTable.Append("<td><img  src='../img/Edit.png' style='top: 2px;width:16px;" & strStyleforButton & "' data-test='" & dr("TSC_PDCODESUB") & "'  data-pgcode='" & dr("pg_code") & "'  data-entered='" & dr("TSC_ENTERED") & "'   data-Bmno='" & dr("bm_no") & "' data-ptno='" & dr("Pt_no") & "' data-TestDate='" & BMD_DATE & "'  data-BmdDate='" & CDate(dr("BMD_DATE")).ToString("dd/MM/yyyy hh:mm:ss tt", Globalization.CultureInfo.InvariantCulture) & "' data-pdcode='" & dr("Pd_Code") & "' data-test='" & dr("TSC_PDCODESUB") & "' data-type='" & dr("PDC_REPTYPE") & "' data-bmccnt='" & dr("BMC_CNT") & "' data-namemainproc='" & HttpUtility.HtmlEncode(dr("pdc_desc")) & "' data-bmcslno='" & dr("bmc_slno") & "' data-SmcSlno='" & dr("smc_slno") & "' data-nametest='" & HttpUtility.HtmlEncode(dr("testDesc")) & "' data-machineresult='" & dr("TSC_MACHINERESULT") & "' alt='Result Edit' class='btnresultEntry NewButton' title='Result Editing'></td>")
 
 
                             If dr("TSC_PRINTED") = "B" Then
@@ -530,26 +530,26 @@ Partial Public Class LR_ResultVerificationHome
                                 Dim strReason As String = ""
                                 Dim strUser As String = ""
                                 If dasPrintBlock.Rows.Count > 0 Then
-                                    strReason = "data-BlockReason='" & IIf(IsDBNull(dasPrintBlock.Rows(0)("RBC_REASON")), "", dasPrintBlock.Rows(0)("RBC_REASON")) & "'"
-                                    strUser = "data-BlockUser='" & IIf(IsDBNull(dasPrintBlock.Rows(0)("BlkUsName")), "", dasPrintBlock.Rows(0)("BlkUsName")) & "'"
+                                    strReason = "data-BlockReason='" & HttpUtility.HtmlEncode(IIf(IsDBNull(dasPrintBlock.Rows(0)("RBC_REASON")), "", dasPrintBlock.Rows(0)("RBC_REASON"))) & "'"
+                                    strUser = "data-BlockUser='" & HttpUtility.HtmlEncode(IIf(IsDBNull(dasPrintBlock.Rows(0)("BlkUsName")), "", dasPrintBlock.Rows(0)("BlkUsName"))) & "'"
                                 Else
                                     strReason = "data-BlockReason=''"
                                     strUser = "data-BlockUser=''"
                                 End If
-                                sbTable.Append("<td><img  src='../img/UnBlockPrint.png' style='top: 2px;" & strbtnstylePrint & "' " & strReason & " " & strUser & " data-test='" & dr("TSC_PDCODESUB") & "' data-Ptname='" & dr("PTC_NAME") & "'  data-pdcode='" & dr("Pd_Code") & "' data-TestName='" & dr("testDesc") & "' data-test='" & dr("TSC_PDCODESUB") & "' data-bmccnt='" & dr("BMC_CNT") & "' data-bmno='" & dr("BM_NO") & "' data-bmcslno='" & dr("bmc_slno") & "' data-PatId='" & dr("pt_no") & "' alt='Print Blocked' class='btnUnBlockprint imgPrint' title='Print Blocked' /></td>")
+                                sbTable.Append("<td><img  src='../img/UnBlockPrint.png' style='top: 2px;" & strbtnstylePrint & "' " & strReason & " " & strUser & " data-test='" & dr("TSC_PDCODESUB") & "' data-Ptname='" & HttpUtility.HtmlEncode(dr("PTC_NAME")) & "'  data-pdcode='" & dr("Pd_Code") & "' data-TestName='" & HttpUtility.HtmlEncode(dr("testDesc")) & "' data-test='" & dr("TSC_PDCODESUB") & "' data-bmccnt='" & dr("BMC_CNT") & "' data-bmno='" & dr("BM_NO") & "' data-bmcslno='" & dr("bmc_slno") & "' data-PatId='" & dr("pt_no") & "' alt='Print Blocked' class='btnUnBlockprint imgPrint' title='Print Blocked' /></td>")
 
                             Else
                                 If dr("TSC_ENTERED") = "N" Then
                                     sbTable.Append("<td></td>")
                                 Else
 
-                                    sbTable.Append("<td><img  src='../img/PrintBlock.png' style='top: 2px;" & strbtnstylePrint & "' data-Ptname='" & dr("PTC_NAME") & "'  data-pdcode='" & dr("Pd_Code") & "' data-TestName='" & dr("testDesc") & "' data-test='" & dr("TSC_PDCODESUB") & "' data-bmccnt='" & dr("BMC_CNT") & "' data-bmno='" & dr("BM_NO") & "' data-bmcslno='" & dr("bmc_slno") & "' data-PatId='" & dr("pt_no") & "' alt='Block Print' class='btnBlockprint NewButton' title='Block Print' /></td>")
+                                    sbTable.Append("<td><img  src='../img/PrintBlock.png' style='top: 2px;" & strbtnstylePrint & "' data-Ptname='" & HttpUtility.HtmlEncode(dr("PTC_NAME")) & "'  data-pdcode='" & dr("Pd_Code") & "' data-TestName='" & HttpUtility.HtmlEncode(dr("testDesc")) & "' data-test='" & dr("TSC_PDCODESUB") & "' data-bmccnt='" & dr("BMC_CNT") & "' data-bmno='" & dr("BM_NO") & "' data-bmcslno='" & dr("bmc_slno") & "' data-PatId='" & dr("pt_no") & "' alt='Block Print' class='btnBlockprint NewButton' title='Block Print' /></td>")
                                 End If
                             End If
 
                         Else
                             sbTable.Append("<td></td>")
-                            sbTable.Append("<td><img  src='../img/Edit.png' style='top: 2px;width:16px;" & strStyleforButton & "' data-test='" & dr("TSC_PDCODESUB") & "'  data-pgcode='" & dr("pg_code") & "'  data-entered='" & dr("TSC_ENTERED") & "'   data-Bmno='" & dr("bm_no") & "' data-ptno='" & dr("Pt_no") & "' data-TestDate='" & BMD_DATE & "'  data-BmdDate='" & CDate(dr("BMD_DATE")).ToString("dd/MM/yyyy hh:mm:ss tt", Globalization.CultureInfo.InvariantCulture) & "' data-pdcode='" & dr("Pd_Code") & "' data-test='" & dr("TSC_PDCODESUB") & "' data-type='" & dr("PDC_REPTYPE") & "' data-bmccnt='" & dr("BMC_CNT") & "' data-namemainproc='" & dr("pdc_desc") & "' data-bmcslno='" & dr("bmc_slno") & "' data-SmcSlno='" & dr("smc_slno") & "' data-nametest='" & dr("testDesc") & "' data-machineresult='" & dr("TSC_MACHINERESULT") & "' alt='Result Edit' class='btnresultEntry NewButton' title='Result Editing'></td>")
+                            sbTable.Append("<td><img  src='../img/Edit.png' style='top: 2px;width:16px;" & strStyleforButton & "' data-test='" & dr("TSC_PDCODESUB") & "'  data-pgcode='" & dr("pg_code") & "'  data-entered='" & dr("TSC_ENTERED") & "'   data-Bmno='" & dr("bm_no") & "' data-ptno='" & dr("Pt_no") & "' data-TestDate='" & BMD_DATE & "'  data-BmdDate='" & CDate(dr("BMD_DATE")).ToString("dd/MM/yyyy hh:mm:ss tt", Globalization.CultureInfo.InvariantCulture) & "' data-pdcode='" & dr("Pd_Code") & "' data-test='" & dr("TSC_PDCODESUB") & "' data-type='" & dr("PDC_REPTYPE") & "' data-bmccnt='" & dr("BMC_CNT") & "' data-namemainproc='" & HttpUtility.HtmlEncode(dr("pdc_desc")) & "' data-bmcslno='" & dr("bmc_slno") & "' data-SmcSlno='" & dr("smc_slno") & "' data-nametest='" & HttpUtility.HtmlEncode(dr("testDesc")) & "' data-machineresult='" & dr("TSC_MACHINERESULT") & "' alt='Result Edit' class='btnresultEntry NewButton' title='Result Editing'></td>")
                             sbTable.Append("<td></td>")
                         End If
 

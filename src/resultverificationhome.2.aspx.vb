@@ -106,7 +106,7 @@ Partial Public Class LR_ResultVerificationHome
             End If
             Dim lstv As String = "BW,PW,PN,SW,WW,SR"
             If IsNothing(Request("SearchSelection")) = False Then
-                If lstv.Contains(Request("SearchSelection")) = True Then
+                If lstv.Contains(Request("SearchSelection")) = True AndAlso Not IsNothing(cmbWiseSelection.Items.FindByValue(Request("SearchSelection").Trim())) Then
                     lstItm = cmbWiseSelection.Items.FindByValue(Request("SearchSelection").Trim())
                     hidSearchParam.Value = Request("SearchSelection").Trim()
                 Else
@@ -123,7 +123,7 @@ Partial Public Class LR_ResultVerificationHome
             Dim _genFn As New GenFunction
             _genFn.AddToLogFile("Method : " & System.Reflection.MethodBase.GetCurrentMethod().Name & " , Exception: " & ex.Message &
                                                                       " Exception Path : " & Web.HttpContext.Current.Request.RawUrl, ex, "", "")
-
+            _genFn.RunScript(Me, "ShowError('Error','Something wrong happens ');", True)
         End Try
     End Sub
 #End Region
@@ -135,7 +135,7 @@ Partial Public Class LR_ResultVerificationHome
         Try
             Dim objData As DataTable = New DataTable
             objData = objLR.GetLabCancelReasonMaster()
-            If Not IsNothing(objData) And objData.Rows.Count > 0 Then
+            If Not IsNothing(objData) AndAlso objData.Rows.Count > 0 Then
                 ddlCancelreason.DataSource = objData
                 ddlCancelreason.DataValueField = "RS_CODE"
                 ddlCancelreason.DataTextField = "RSC_DESC"
@@ -185,7 +185,7 @@ Partial Public Class LR_ResultVerificationHome
             Det &= "<div style='width:100%;box-sizing:border-box;max-height:265px;margin-bottom:5px;overflow-y:auto'>"
             For Each dr In dt.Select("", "PGC_DESC")
                 If hdnNSCode.Value <> "" Then
-                    If hdnNSCode.Value.Contains(dr("PG_CODE").ToString) = True Then
+                    If hdnNSCode.Value.Split(","c).Contains(dr("PG_CODE").ToString) = True Then
                         LiStrAct = " class='Active' "
                         ChkStr = " checked='checked' "
                         SelNsc &= dr("PG_CODE") & ","

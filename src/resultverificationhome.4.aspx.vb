@@ -66,7 +66,7 @@ Partial Class LR_ResultVerificationHome
                     For Each Gtabs As DataRow In Grouptab.Rows
 
                         sb.Append("<tr>")
-                        sb.Append("<td colspan='4'>Test: <b style='color: #0097FF;'>" & Gtabs("pdc_desc") & "</b></td>")
+                        sb.Append("<td colspan='4'>Test: <b style='color: #0097FF;'>" & HttpUtility.HtmlEncode(Gtabs("pdc_desc")) & "</b></td>")
                         sb.Append("</tr>")
 
 
@@ -74,7 +74,7 @@ Partial Class LR_ResultVerificationHome
                         For Each k As DataRow In Machinetab.Select(" mapcode='" & Gtabs("mapcode") & "'", "ins_date asc")
 
 
-                            sb.Append("<tr class='ItemTR' data-PdCode='" & PdCode.Trim & "' data-BmcSlno='" & BmcSlno.Trim & "' data-TestCode='" & k("mapcode") & "'  data-NormType='" & k("normtype") & "' data-Result='" & k("result") & "'>")
+                            sb.Append("<tr class='ItemTR' data-PdCode='" & HttpUtility.HtmlEncode(PdCode.Trim) & "' data-BmcSlno='" & HttpUtility.HtmlEncode(BmcSlno.Trim) & "' data-TestCode='" & k("mapcode") & "'  data-NormType='" & k("normtype") & "' data-Result='" & k("result") & "'>")
 
                             sb.Append("<td><b>" + New GenFunction().GetDateString(k("ins_date"), "dd/MM/yyyy hh:mm:ss tt") + "</b></td>")
                             sb.Append("<td><b>" & k("result") & "</b></td>")
@@ -97,7 +97,9 @@ Partial Class LR_ResultVerificationHome
 
             Return sb.ToString
         Catch ex As Exception
-            Return ""
+            Dim genfun As New GenFunction()
+            genfun.AddToLogFile("Method : " & MethodBase.GetCurrentMethod().Name & " , Exception: " & ex.Message & " Exception Path : " & Current.Request.RawUrl, ex, "", "")
+            Return "Error Happens"
         Finally
         End Try
     End Function
@@ -148,7 +150,9 @@ Partial Class LR_ResultVerificationHome
 
             Return sb.ToString
         Catch ex As Exception
-            Return ""
+            Dim genfun As New GenFunction()
+            genfun.AddToLogFile("Method : " & MethodBase.GetCurrentMethod().Name & " , Exception: " & ex.Message & " Exception Path : " & Current.Request.RawUrl, ex, "", "")
+            Return "Error Happens"
         Finally
         End Try
     End Function
@@ -213,7 +217,7 @@ Partial Class LR_ResultVerificationHome
                     sb.Append("<tr " & sStyl & "><td>")
                     sb.Append("<input type='checkbox' id='ChkTest' class='chkAcc' runat='server'  " & IIf(ChTest("TSC_ENTERED") = "N", "style='display:none'", "checked='checked'") & " />")
                     sb.Append("</td>")
-                    sb.Append("<td style='font-size: 11px;'>" & IIf(IsDBNull(ChTest("testDesc")), "", ChTest("testDesc")) & "")
+                    sb.Append("<td style='font-size: 11px;'>" & HttpUtility.HtmlEncode(IIf(IsDBNull(ChTest("testDesc")), "", ChTest("testDesc"))) & "")
                     sb.Append(" <input type='hidden'  id='hidpdcode' value=" & IIf(IsDBNull(ChTest("tsc_pdcodesub")), "", ChTest("tsc_pdcodesub")) & " /> </td></tr>")
 
                 Next
@@ -299,7 +303,7 @@ Partial Class LR_ResultVerificationHome
                     sb.Append("<tr " & sStyl & "><td>")
                     sb.Append("<input type='checkbox' id='ChkTest' class='chkAcc' runat='server'  " & IIf(ChTest("TSC_ENTERED") = "N", "", "checked='checked'") & " />")
                     sb.Append("</td>")
-                    sb.Append("<td style='font-size: 11px;'>" & IIf(IsDBNull(ChTest("testDesc")), "", ChTest("testDesc")) & "")
+                    sb.Append("<td style='font-size: 11px;'>" & HttpUtility.HtmlEncode(IIf(IsDBNull(ChTest("testDesc")), "", ChTest("testDesc"))) & "")
                     sb.Append(" <input type='hidden'  id='hidpdcode' value=" & IIf(IsDBNull(ChTest("tsc_pdcodesub")), "", ChTest("tsc_pdcodesub")) & " /> </td></tr>")
 
                 Next

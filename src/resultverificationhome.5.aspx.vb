@@ -354,6 +354,7 @@ Partial Class LR_ResultVerificationHome
         Catch ex As Exception
             Dim objProblogfile As New GenFunction()
             objGenFun.AddToLogFile("Method : " & System.Reflection.MethodBase.GetCurrentMethod().Name & " , Exception: " + ex.Message & " Exception Path : " & HttpContext.Current.Request.RawUrl, ex)
+            Return "F"
         End Try
     End Function
 

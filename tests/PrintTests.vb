@@ -49,9 +49,10 @@ Public Class PrintTests
     <Fact>
     Public Sub ResultMailShowsTheMailDialogForTheBill()
         ResetDatabase()
+        Db("UPDATE BILL SET PTC_NAME = 'John D''Souza' WHERE BMC_SLNO = 'B0201'")
         SignIn("U02")
         Dim html As String = LR_ResultVerificationHome.ResultMail(Param("ptNo", "P001", "BmcSlno", "B0201", "bmNo", "BL-2001"))
-        Assert.Contains("<b style=''>John Mathew</b>", html)
+        Assert.Contains("<b style=''>John D&#39;Souza</b>", html)
         Assert.Contains("data-emailid='john.mathew@example.com'", html)
         Assert.Contains("<b style=''>BL-2001</b>", html)
         Assert.Equal({"HB01", "HBSA"}, PrintedTests())

@@ -89,14 +89,20 @@ Public Class SiteTests
 
     <Fact>
     Public Sub LoadHomePostbackKeepsTheChosenProcedureGroups()
-        Dim c As HttpClient = Client("U01")
-        Dim page As String = Html(c.GetAsync(PageUrl).Result)
-        Dim form = Regex.Matches(page, "name=""(__\w+)"" id=""__\w+"" value=""([^""]*)""").Cast(Of Match)().ToDictionary(Function(m) m.Groups(1).Value, Function(m) m.Groups(2).Value)
-        form("__EVENTTARGET") = "ctl00$DoctorContentPlaceHolder$BtntempLoadHome"
-        form("ctl00$DoctorContentPlaceHolder$hdnNSCode") = "HAEM"
-        Dim back As String = Html(c.PostAsync(PageUrl, New FormUrlEncodedContent(form)).Result)
-        Assert.Equal("HAEM", CheckedGroups(back))
-        Assert.Contains("LoadDocHome();", back)
+        ResetDatabase()
+        Try
+            Db("INSERT INTO PROCEDURE_GROUP (PG_CODE, PGC_DESC) VALUES ('HAE', 'HAEMOGLOBIN STUDIES')")   ' its code within HAEM
+            Dim c As HttpClient = Client("U01")
+            Dim page As String = Html(c.GetAsync(PageUrl).Result)
+            Dim form = Regex.Matches(page, "name=""(__\w+)"" id=""__\w+"" value=""([^""]*)""").Cast(Of Match)().ToDictionary(Function(m) m.Groups(1).Value, Function(m) m.Groups(2).Value)
+            form("__EVENTTARGET") = "ctl00$DoctorContentPlaceHolder$BtntempLoadHome"
+            form("ctl00$DoctorContentPlaceHolder$hdnNSCode") = "HAEM"
+            Dim back As String = Html(c.PostAsync(PageUrl, New FormUrlEncodedContent(form)).Result)
+            Assert.Equal("HAEM", CheckedGroups(back))
+            Assert.Contains("LoadDocHome();", back)
+        Finally
+            ResetDatabase()
+        End Try
     End Sub
 
     <Fact>

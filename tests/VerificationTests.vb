@@ -63,10 +63,11 @@ Public Class VerificationTests
         Assert.Contains("Positive 1:160</span>", RowOf(html, "WIDL"))                 ' character result, its normal value
         Assert.Contains(">A</div>Negative</td>", RowOf(html, "WIDL"))
         Assert.Contains("data-remark='Done at Metro Labs'", RowOf(html, "WIDL"))
-        Assert.Contains("data-remarks='Fever Since Five Days'", RowOf(html, "WIDL"))
+        Assert.Contains("data-remarks='Patient&#39;s Fever Since Five Days'", RowOf(html, "WIDL"))  ' the quote kept inside the attribute
         Assert.Contains("id='SelectStatus' disabled='disabled'", RowOf(html, "HBSA"))   ' not entered
         Assert.Contains("class='DblVeri Legend LGShadow'", RowOf(html, "GLUC"))
         Assert.Contains("<td class='TextHidden' title='Lipid Profile'>", RowOf(html, "CHOL"))
+        Assert.Contains("Result Is Abnormal", RowOf(html, "CHOL"))                     ' above its upper bound, with no lower one
         Assert.Contains("checked type='checkbox' class='chkHide'", RowOf(html, "TRIG"))
         Assert.DoesNotContain("checked type='checkbox' class='chkHide'", RowOf(html, "CHOL"))
         Assert.Contains("btnFormulaCalculation", RowOf(html, "LDLC"))
@@ -151,7 +152,7 @@ Public Class VerificationTests
     Public Sub UpdateTestResultSatusWithAnInvalidDateChangesNothing()
         ResetDatabase()
         SignIn("U01")
-        Assert.Null(LR_ResultVerificationHome.UpdateTestResultSatus(StatusParams("1", "HB01", "HB01", "S0101", "Y", "", bmDate:="2026-12-02 08:00")))
+        Assert.Equal("F", LR_ResultVerificationHome.UpdateTestResultSatus(StatusParams("1", "HB01", "HB01", "S0101", "Y", "", bmDate:="2026-12-02 08:00")))
         Assert.Equal("N||T01||N", Check("B0101", "HB01"))
     End Sub
 

@@ -6,10 +6,10 @@ INSERT INTO BILL (BMC_SLNO, BM_NO, BMD_DATE, PT_NO, PTC_NAME, BMC_MOBILENO, BMC_
 INSERT INTO BILL_DETAIL (BMC_SLNO, BMC_CNT, PD_CODE, BDN_REFUNDAMT, BDC_REMARKS) VALUES
     ('B0101', 1, 'HB01', 0, NULL),                        -- low haemoglobin (abnormal, with symbol), print blocked
     ('B0101', 2, 'WBCC', 150, NULL),                      -- panic value with advice; partly refunded
-    ('B0101', 3, 'WIDL', 0, 'FEVER SINCE FIVE DAYS'),     -- character test done outside; procedure remarks
+    ('B0101', 3, 'WIDL', 0, 'PATIENT''S FEVER SINCE FIVE DAYS'), -- character test done outside; procedure remarks
     ('B0101', 4, 'HBSA', 0, NULL),                        -- not entered
     ('B0101', 5, 'GLUC', 0, NULL),                        -- double verification, no preliminary check yet
-    ('B0101', 6, 'LIPD', 0, NULL);                        -- group: CHOL HDLC TRIG (hidden) LDLC (formula)
+    ('B0101', 6, 'LIPD', 0, NULL);                        -- group: CHOL (no lower bound) HDLC TRIG (hidden) LDLC (formula)
 INSERT INTO TEST_RESULT (BMC_SLNO, BMC_CNT, PD_CODE, TSC_PDCODESUB, TSC_MAIN_PDCODESUB, TGN_NO, SMC_SLNO, BMD_COLL, TSD_DATE,
     TSC_ENTERED, TSC_PRINTED, TSC_RESULTHIDE, TSC_RESULT, TSN_RESULT, TSC_RESULTSYMBOL, TSC_UNITS, TSC_NORMAL, TSN_FROM_NORM,
     TSN_TO_NORM, TSC_ABNORMAL, TSC_PANIC, TSC_TESTOUTSIDE, TSC_TESTOUTSIDEREMARKS, TSC_ADVICE, LT_CODE) VALUES
@@ -18,7 +18,7 @@ INSERT INTO TEST_RESULT (BMC_SLNO, BMC_CNT, PD_CODE, TSC_PDCODESUB, TSC_MAIN_PDC
     ('B0101', 3, 'WIDL', 'WIDL', NULL, 1, 'S0102', '2026-12-02 08:30:00', '2026-12-02 12:00:00', 'Y', 'N', 'N', 'Positive 1:160', NULL, NULL, NULL, 'Negative', NULL, NULL, 'Y', 'N', 'Y', 'Done at Metro Labs', NULL, 'T02'),
     ('B0101', 4, 'HBSA', 'HBSA', NULL, 1, 'S0102', '2026-12-02 08:30:00', NULL, 'N', 'N', 'N', NULL, NULL, NULL, NULL, 'Non Reactive', NULL, NULL, 'N', 'N', 'N', NULL, NULL, NULL),
     ('B0101', 5, 'GLUC', 'GLUC', NULL, 1, 'S0103', '2026-12-02 08:30:00', '2026-12-02 10:10:00', 'Y', 'N', 'N', NULL, 98, NULL, 'mg/dL', NULL, 70, 110, 'N', 'N', 'N', NULL, NULL, 'T01'),
-    ('B0101', 6, 'LIPD', 'CHOL', 'LIPD', 1, 'S0104', '2026-12-02 08:30:00', '2026-12-02 11:00:00', 'Y', 'N', 'N', NULL, 240, NULL, 'mg/dL', NULL, 0, 200, 'Y', 'N', 'N', NULL, NULL, 'T02'),
+    ('B0101', 6, 'LIPD', 'CHOL', 'LIPD', 1, 'S0104', '2026-12-02 08:30:00', '2026-12-02 11:00:00', 'Y', 'N', 'N', NULL, 240, NULL, 'mg/dL', NULL, NULL, 200, 'Y', 'N', 'N', NULL, NULL, 'T02'),
     ('B0101', 6, 'LIPD', 'HDLC', 'LIPD', 2, 'S0104', '2026-12-02 08:30:00', '2026-12-02 11:00:00', 'Y', 'N', 'N', NULL, 40, NULL, 'mg/dL', NULL, 40, 60, 'N', 'N', 'N', NULL, NULL, 'T02'),
     ('B0101', 6, 'LIPD', 'TRIG', 'LIPD', 3, 'S0104', '2026-12-02 08:30:00', '2026-12-02 11:00:00', 'Y', 'N', 'Y', NULL, 150, NULL, 'mg/dL', NULL, 0, 150, 'N', 'N', 'N', NULL, NULL, 'T02'),
     ('B0101', 6, 'LIPD', 'LDLC', 'LIPD', 4, 'S0104', '2026-12-02 08:30:00', '2026-12-02 11:00:00', 'Y', 'N', 'N', NULL, 170, NULL, 'mg/dL', NULL, 0, 130, 'Y', 'N', 'N', NULL, NULL, 'T02');
