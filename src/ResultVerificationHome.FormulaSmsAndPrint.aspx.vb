@@ -8,44 +8,29 @@ Imports System.Text
 Imports Cylaza.Mediware.CAS.Core
 Imports Cylaza.Mediware.CAS.Domain
 Imports System.Data
-Imports System.IO.StringReader
-Imports System.IO.StringWriter
-Imports System.Math
 Imports System.Reflection
-Imports System.Web.HttpServerUtility
 Imports System.Web.UI
-Imports System.Web.UI.Control
-Imports System.Web.UI.ControlCollection
 Imports System.Web.UI.WebControls
 Imports System.Web.UI.HtmlControls
 Imports System.Configuration
-Imports Cylaza.Mediware.CAS.Core.ReportDTO
 Partial Class LR_ResultVerificationHome
     Inherits System.Web.UI.Page
     <WebMethod()>
     Public Shared Function FormulaCalculation(paramData As Dictionary(Of String, String)) As String
-        Dim BmcSlNo As String
-        Dim ProcCode As String
-        Dim strFormula As String
-        Dim strErr As String
+        Dim BmcCnt As String
+        Dim BmcSlno As String
+        Dim FormulaTestCode As String
         Dim _genFn As GenFunction
         Dim objBll As New Cylaza.Mediware.CAS.Domain.LabResultBLL
-        Dim consDt As New DataTable
-        Dim sb As New StringBuilder
         _genFn = New GenFunction()
-        sb.Append("")
-        strErr = ""
         Try
             _genFn.CheckSession()
-            BmcSlNo = ""
-            ProcCode = ""
-            strFormula = ""
-            BmcSlNo = paramData("BmcCnt")
-            ProcCode = paramData("BmcSlno")
-            strFormula = paramData("TestPdCode")
+            BmcCnt = paramData("BmcCnt")
+            BmcSlno = paramData("BmcSlno")
+            FormulaTestCode = paramData("TestPdCode")
             Dim strStaticFormula As String = ""
             Dim FormulaDT As DataTable
-            FormulaDT = objBll.getProcedureFormula(strFormula)
+            FormulaDT = objBll.getProcedureFormula(FormulaTestCode)
             If Not IsDBNull(FormulaDT.Rows(0)("PDC_FORMULA")) Then
                 strStaticFormula = FormulaDT.Rows(0)("PDC_FORMULA")
             End If
@@ -64,7 +49,7 @@ Partial Class LR_ResultVerificationHome
                             Dim TestProcCode As String = strStaticFormula.Substring(NextIndex + 1, 4)
                             If TestProcCode.Trim.Length = 4 Then
                                 Dim tmpDt As New DataTable
-                                tmpDt = objBll.GetResultForFormulaCalculation(TestProcCode.Trim, ProcCode.Trim, BmcSlNo)
+                                tmpDt = objBll.GetResultForFormulaCalculation(TestProcCode.Trim, BmcSlno.Trim, BmcCnt)
                                 If tmpDt.Rows.Count > 0 Then
                                     If tmpDt.Rows(0)("TSC_NORMTYPE") = "C" Then
                                         Return "C " & tmpDt.Rows(0)("pdc_desc") & " Is Not Numeric Type !"
@@ -89,7 +74,7 @@ Partial Class LR_ResultVerificationHome
                 End While
                 strStaticFormula = strStaticFormula.Replace("!", "")
                 Dim strResult As String
-                strResult = objBll.GetResultFromFormula(strStaticFormula.Trim, strFormula, ProcCode, BmcSlNo)
+                strResult = objBll.GetResultFromFormula(strStaticFormula.Trim, FormulaTestCode, BmcSlno, BmcCnt)
                 If strResult.Trim = "E" Then
                     Return "E"
                 Else
@@ -97,9 +82,7 @@ Partial Class LR_ResultVerificationHome
                 End If
             End If
         Catch ex As Exception
-            Dim objGenFn As GenFunction
             Dim Errmsg As String
-            objGenFn = New GenFunction()
             Errmsg = "Method : " + System.Reflection.MethodInfo.GetCurrentMethod().Name + " , " + "Exception: " + ex.Message + " " + "Exception Path : " + HttpContext.Current.Request.RawUrl
             _genFn.AddToLogFile(Errmsg, ex, "", "")
             Return "E"
@@ -109,17 +92,8 @@ Partial Class LR_ResultVerificationHome
     Public Shared Function SendSMSWhenLastLabResultVerified(paramData As Dictionary(Of String, String)) As String
         Dim _genFn As GenFunction
         Dim objBll As New Cylaza.Mediware.CAS.Domain.LabResultBLL
-        Dim vresultResult As New DataTable
-        Dim vresult As LabResultVerifyDTO
-        Dim sb As New StringBuilder
         _genFn = New GenFunction()
-        vresult = New LabResultVerifyDTO()
-        Dim _genSMS As New GenFunction
-        Dim BmcNo As String
-        sb.Append("")
-        BmcNo = ""
         Dim bmcSlNo As String = ""
-        Dim strSiteCrit As String = ""
         Dim URLLink As String = ""
         Dim strURL As String = ""
         Dim _Critw As New Criteria
@@ -140,7 +114,7 @@ Partial Class LR_ResultVerificationHome
                     strURL = dtMultiStaticIP.Rows(0)("MultiStaticIP").ToString
                 End If
                 If strURL <> "" Then
-                    Dim strHmacKey As String = _genSMS.GetHMACSHA256(bmcSlNo, "ElAPISession", True)
+                    Dim strHmacKey As String = _genFn.GetHMACSHA256(bmcSlNo, "ElAPISession", True)
                     URLLink = strURL + "/Labresult/ResultPrintPreview.aspx?Page=SMSLinkView&BmcSlno=" + bmcSlNo + "&Mode=P" + "&HoCode=" & HttpContext.Current.Session("HoCode") &
                         "&uscode=" & HttpContext.Current.Session("usercode") & "&Session=" & strHmacKey
                 End If
@@ -169,14 +143,7 @@ Partial Class LR_ResultVerificationHome
     Public Shared Function UpdateAllTestGroupResultSatus(paramData As Dictionary(Of String, String)) As String
         Dim _genFn As GenFunction
         Dim objBll As New Cylaza.Mediware.CAS.Domain.LabResultBLL
-        Dim vresultResult As New DataTable
-        Dim vresult As LabResultVerifyDTO
-        Dim sb As New StringBuilder
         _genFn = New GenFunction()
-        vresult = New LabResultVerifyDTO()
-        sb.Append("")
-        Dim BmcNo As String
-        BmcNo = ""
         Try
             _genFn.CheckSession()
             Dim ObjUpd = objBll.UpdateAllTestGroupResultSatus(paramData("BmcSlno"), paramData("type"), paramData("DblVeri"), paramData("ProvResult"), paramData("PgCode").Trim.TrimEnd(","c), paramData("pdCode").Trim, paramData("BmcCnt").Trim)
@@ -188,9 +155,7 @@ Partial Class LR_ResultVerificationHome
             End If
             Return ObjUpd
         Catch ex As Exception
-            Dim objGenFn As GenFunction
             Dim Errmsg As String
-            objGenFn = New GenFunction()
             Errmsg = "Method : " + System.Reflection.MethodInfo.GetCurrentMethod().Name + " , " + "Exception: " + ex.Message + " " + "Exception Path : " + HttpContext.Current.Request.RawUrl
             _genFn.AddToLogFile(Errmsg, ex, "", "")
             Return "F"
@@ -205,11 +170,9 @@ Partial Class LR_ResultVerificationHome
     <WebMethod()>
     Public Shared Function ResultPrint(paramData As Dictionary(Of String, String)) As String
         Dim PrintResult As String
-        Dim objPrintData As Table
         Dim dtPrintDetail As DataTable
         Dim LabParam As LABParameterSettingDTO
         Try
-            objPrintData = New Table
             Dim UserMenuDt As DataTable = New MenuBLL().GetUserMenuData(HttpContext.Current.Session("HoCode"), HttpContext.Current.Session("UserCode"), HttpContext.Current.Session("UserName"), "LR", "S", "")
             Dim sGroupHideRow As Integer = 0
             sGroupHideRow = UserMenuDt.Select("CMENU_UNIQUEID='ALLOW_TO_VIEW_HIDDEN_RESU'").Count
@@ -254,11 +217,9 @@ Partial Class LR_ResultVerificationHome
 
                 End If
             Next
-            LabParam = New LABParameterSettingDTO()
             LabParam = objLrBll.GetLabParameter(HttpContext.Current.Session("HoCode"), HttpContext.Current.Session("LbCode"))
-            If CStr(LabParam.PrintStatusRV) = "Y" Then
-                Dim objLbBll As New LabResultBLL
-                Dim objPrint = objLbBll.UpdatePrintStatus(dtPrintDetail, CStr(LabParam.PrintStatusRV))
+            If LabParam.PrintStatusRV = "Y" Then
+                objLrBll.UpdatePrintStatus(dtPrintDetail, LabParam.PrintStatusRV)
             End If
             HttpContext.Current.Session("PrintData") = dtPrintDetail
             If dtPrintDetail.Rows.Count > 0 Then
