@@ -1,4 +1,3 @@
-Imports System.Data.SqlClient
 Imports System.IO
 Imports System.Web
 Imports System.Web.UI
@@ -28,8 +27,6 @@ Partial Public Class LR_ResultVerificationHome
 
             Dim objMenuBLL = New MenuBLL
             Dim dtAccessMenus As New DataTable
-            Dim sb As New Text.StringBuilder
-            Dim strMenuData As String = ""
             If IsNothing(HttpContext.Current.Session("HoCode")) Then
                 sbTable.Append("<div>Session Expires</div>")
                 html = sbTable.ToString
@@ -95,7 +92,6 @@ Partial Public Class LR_ResultVerificationHome
             End If
 
 
-            Dim dsData As New DataTable
             gn.CheckSession()
             Dim delimiters As Char() = New Char() {","c}
             paramData.Item("pg_Code") = paramData.Item("pg_Code").ToString.TrimEnd(delimiters)
@@ -124,8 +120,7 @@ Partial Public Class LR_ResultVerificationHome
             If dt.Rows.Count > 0 Then
                 Dim dataView As New DataView(dt)
                 Dim dtProce As DataTable = dataView.ToTable(True, "pd_code", "PDC_GROUP", "bmc_slno", "MainProcedure", "bmc_cnt", "bm_no", "BDN_REFUNDAMT", "pt_no")
-                Dim dataView1 As New DataView(dt)
-                Dim headBill As DataTable = dataView1.ToTable(True, "bmc_slno", "bm_no", "pt_no")
+                Dim headBill As DataTable = dataView.ToTable(True, "bmc_slno", "bm_no", "pt_no")
                 sbTable.Append("<table id='tblVerification' cellpading='2' cellspacing='0' style='width:100%;margin: 0px;padding: 0px;border: 1px solid rgb(192, 232, 247);' class='CommonTable'>")
                 sbTable.Append("<thead style='background-color:  rgb(189, 189, 189);'>")
 
@@ -172,8 +167,6 @@ Partial Public Class LR_ResultVerificationHome
                 sbTable.Append("</thead>")
 
                 For Each row As DataRow In dtProce.Rows
-                    Dim objProcedure = dt.Rows(0)("PD_CODE")
-
                     sbTable.Append("<tbody>")
                     Dim strGrouping = ""
                     Dim PartialrefundImg = ""
@@ -227,15 +220,13 @@ Partial Public Class LR_ResultVerificationHome
                         End If
                         sbTable.Append("<tr class='ContentClass " & strEdit & "'  " & checkAbsent & " data-entered='" & dr("TSC_ENTERED") & "'  data-DblVeri='" & dr("PDC_DOUBLEVERIFICATION") & "'  data-Bmno='" & dr("bm_no") & "' data-ptno='" & dr("Pt_no") & "' data-TestDate='" & BMD_DATE & "'  data-BmdDate='" & CDate(dr("BMD_DATE")).ToString("dd/MM/yyyy hh:mm:ss tt", Globalization.CultureInfo.InvariantCulture) & "' data-pdcode='" & dr("Pd_Code") & "' data-test='" & dr("TSC_PDCODESUB") & "' data-type='" & dr("PDC_REPTYPE") & "' data-bmccnt='" & dr("BMC_CNT") & "' data-namemainproc='" & HttpUtility.HtmlEncode(dr("pdc_desc")) & "' data-bmcslno='" & dr("bmc_slno") & "'  data-SmcSlno='" & dr("smc_slno") & "' data-nametest='" & HttpUtility.HtmlEncode(dr("testDesc")) & "'  data-remark='" & HttpUtility.HtmlEncode(dr("TESTOUTSIDEREMARKS")) & "' data-smcslno='" & (If(Not IsDBNull(dr("SMC_SLNO")), dr("SMC_SLNO").ToString, "")) & "' data-pdcgroup='" & dr("PDC_GROUP") & "' data-pdcodemain='" & (If(Not IsDBNull(dr("TSC_MAIN_PDCODESUB")), dr("TSC_MAIN_PDCODESUB").ToString, "")) & "' >")
                         Dim datasub = dr("Subprocedure")
-                        Dim datasubTitle = dr("Subprocedure")
 
 
                         sbTable.Append("<td class='EnableSelection' >" & (If(Not IsDBNull(dr("SMC_SLNO")), dr("SMC_SLNO").ToString, "")) & "</td>")
-                        sbTable.Append("<td class='TextHidden' title='" & HttpUtility.HtmlEncode(datasubTitle) & "'>" & HttpUtility.HtmlEncode(datasub) & "</td>")
+                        sbTable.Append("<td class='TextHidden' title='" & HttpUtility.HtmlEncode(datasub) & "'>" & HttpUtility.HtmlEncode(datasub) & "</td>")
                         Dim datatest = dr("testDesc")
-                        Dim datatestTitle = dr("testDesc")
 
-                        sbTable.Append("<td class='EnableSelection TextHidden'  title='" & HttpUtility.HtmlEncode(datatestTitle) & "'>" & HttpUtility.HtmlEncode(datatest) & "</td>")
+                        sbTable.Append("<td class='EnableSelection TextHidden'  title='" & HttpUtility.HtmlEncode(datatest) & "'>" & HttpUtility.HtmlEncode(datatest) & "</td>")
 
                         If strType = "C" Then
                             If IsDBNull(dr("TSC_RESULT")) = True Then
@@ -297,39 +288,39 @@ Partial Public Class LR_ResultVerificationHome
 
                             End If
                         End If
-                        Dim NVGFormat As Double = 0
-                        Dim PVGFormat As Double = 0
-                        Dim SVn As Double = 0
-                        Dim sEn As Double = 0
+                        Dim PanicFrom As Double = 0
+                        Dim PanicTo As Double = 0
+                        Dim NormalFrom As Double = 0
+                        Dim NormalTo As Double = 0
                         If dr("PDC_RESULTROUND") = "Y" Then
-                            NVGFormat = FormatNumber(CDec(Val(IIf(IsDBNull(dr("PANIC_FROM")), 0, dr("PANIC_FROM")))), CInt(Val(dr("PDN_RESULTROUND"))), , , TriState.False)
-                            PVGFormat = FormatNumber(CDec(Val(IIf(IsDBNull(dr("PANIC_TO")), 0, dr("PANIC_TO")))), CInt(Val(dr("PDN_RESULTROUND"))), , , TriState.False)
+                            PanicFrom = FormatNumber(CDec(Val(IIf(IsDBNull(dr("PANIC_FROM")), 0, dr("PANIC_FROM")))), CInt(Val(dr("PDN_RESULTROUND"))), , , TriState.False)
+                            PanicTo = FormatNumber(CDec(Val(IIf(IsDBNull(dr("PANIC_TO")), 0, dr("PANIC_TO")))), CInt(Val(dr("PDN_RESULTROUND"))), , , TriState.False)
                             If strType <> "C" Then
-                                Dim VN As Double = 0
-                                Dim eN As Double = 0
+                                Dim FromNorm As Double = 0
+                                Dim ToNorm As Double = 0
                                 If IsDBNull(dr("TSN_FROM_NORM")) = False Then
-                                    VN = dr("TSN_FROM_NORM")
+                                    FromNorm = dr("TSN_FROM_NORM")
                                 End If
                                 If IsDBNull(dr("TSN_TO_NORM")) = False Then
-                                    eN = dr("TSN_TO_NORM")
+                                    ToNorm = dr("TSN_TO_NORM")
                                 End If
-                                SVn = FormatNumber(CDec(Val(VN)), CInt(Val(dr("PDN_RESULTROUND"))), , , TriState.False)
-                                sEn = FormatNumber(CDec(Val(eN)), CInt(Val(dr("PDN_RESULTROUND"))), , , TriState.False)
+                                NormalFrom = FormatNumber(CDec(Val(FromNorm)), CInt(Val(dr("PDN_RESULTROUND"))), , , TriState.False)
+                                NormalTo = FormatNumber(CDec(Val(ToNorm)), CInt(Val(dr("PDN_RESULTROUND"))), , , TriState.False)
                             End If
                         Else
-                            NVGFormat = FormatNumber(CDec(Val(IIf(IsDBNull(dr("PANIC_FROM")), 0, dr("PANIC_FROM")))), 3, , , TriState.False)
-                            PVGFormat = FormatNumber(CDec(Val(IIf(IsDBNull(dr("PANIC_TO")), 0, dr("PANIC_TO")))), 3, , , TriState.False)
+                            PanicFrom = FormatNumber(CDec(Val(IIf(IsDBNull(dr("PANIC_FROM")), 0, dr("PANIC_FROM")))), 3, , , TriState.False)
+                            PanicTo = FormatNumber(CDec(Val(IIf(IsDBNull(dr("PANIC_TO")), 0, dr("PANIC_TO")))), 3, , , TriState.False)
                             If strType <> "C" Then
-                                Dim VN As Double = 0
-                                Dim eN As Double = 0
+                                Dim FromNorm As Double = 0
+                                Dim ToNorm As Double = 0
                                 If IsDBNull(dr("TSN_FROM_NORM")) = False Then
-                                    VN = dr("TSN_FROM_NORM")
+                                    FromNorm = dr("TSN_FROM_NORM")
                                 End If
                                 If IsDBNull(dr("TSN_TO_NORM")) = False Then
-                                    eN = dr("TSN_TO_NORM")
+                                    ToNorm = dr("TSN_TO_NORM")
                                 End If
-                                SVn = FormatNumber(CDec(Val(VN)), 3, , , TriState.False)
-                                sEn = FormatNumber(CDec(Val(eN)), 3, , , TriState.False)
+                                NormalFrom = FormatNumber(CDec(Val(FromNorm)), 3, , , TriState.False)
+                                NormalTo = FormatNumber(CDec(Val(ToNorm)), 3, , , TriState.False)
                             End If
                         End If
 
@@ -352,7 +343,7 @@ Partial Public Class LR_ResultVerificationHome
                             End If
                             sbTable.Append(IIf(IsDBNull(dr("TSC_NORMAL")), "--", dr("TSC_NORMAL")) & "" & strEditForm & "</td>")
                         Else
-                            sbTable.Append("<td  title='Normal Range:&nbsp;" & SVn & "&nbsp;to&nbsp;" & sEn & "' style='line-height:20px;padding-left:20px;'>")
+                            sbTable.Append("<td  title='Normal Range:&nbsp;" & NormalFrom & "&nbsp;to&nbsp;" & NormalTo & "' style='line-height:20px;padding-left:20px;'>")
 
                             If dr("PDC_NORMTYPE") = "N" Then
 
@@ -373,7 +364,7 @@ Partial Public Class LR_ResultVerificationHome
                             ElseIf dr("TSC_ABNORMAL") = "Y" Then
                                 sbTable.Append("<div id='DivAbnormal' title='Result Is Abnormal' class=' Abnormal Legend' style='padding: 3px;line-height: 14px; margin-right: 2px;margin-left:-20px' >A</div>")
                             End If
-                            sbTable.Append(SVn & "&nbsp;to&nbsp;" & sEn & "" & strEditForm & "</td>")
+                            sbTable.Append(NormalFrom & "&nbsp;to&nbsp;" & NormalTo & "" & strEditForm & "</td>")
 
                         End If
 
@@ -382,7 +373,7 @@ Partial Public Class LR_ResultVerificationHome
                             sbTable.Append("<div id='DivPanic' title='Result Is Panic' class=' Panic Legend' style='padding: 3px;line-height: 14px; margin-right: 2px;margin-left:-20px' >P</div>")
                         End If
                         If strType <> "C" Then
-                            sbTable.Append(NVGFormat & "&nbsp;to&nbsp;" & PVGFormat)
+                            sbTable.Append(PanicFrom & "&nbsp;to&nbsp;" & PanicTo)
                         Else
                             sbTable.Append("--")
                         End If
@@ -434,7 +425,6 @@ Partial Public Class LR_ResultVerificationHome
                         sbTable.Append("<td><input type='text'  " & strbtnEdit & " onfocus='this.select();'  class='txtLbDesc' id='txtLbDesc" & iIndex & "' style='width: 91%;'  data-ltCode='" & strlbCode.Trim & "' value='" & HttpUtility.HtmlEncode(strLbDesc) & "' /></td>")
 
                         sbTable.Append("<td><select style='width:110px;' id='SelectStatus' " & strDisEntered & " data-proResult='" & EditDisable & "' data-old='" & dr("TSC_CHECKED").ToString.Trim & "'  class='Select'>")
-                        Dim iPERModi = 0
                         If paramData.Item("Addendum") = "Y" Then
 
                             sbTable.Append("<option selected value='N'>Not Checked</option>")
@@ -449,7 +439,6 @@ Partial Public Class LR_ResultVerificationHome
 
                             If dr("PDC_DOUBLEVERIFICATION") = "Y" Then
                                 If dr("TSC_CHECKED").ToString.Trim = "F" Then
-                                    iPERModi = 1
                                     sbTable.Append("<option selected value='F'>Preliminary Check</option>")
                                 Else
                                     sbTable.Append("<option  value='F'>Preliminary Check</option>")
@@ -471,7 +460,6 @@ Partial Public Class LR_ResultVerificationHome
                             End If
 
                             If dr("TSC_CHECKED").ToString.Trim = "P" Then
-                                iPERModi = 1
                                 sbTable.Append("<option selected value='P' >Provisional Result</option>")
                             Else
                                 sbTable.Append("<option value='P'>Provisional Result</option>")
@@ -565,7 +553,6 @@ Partial Public Class LR_ResultVerificationHome
             html = "Error Happens"
         End Try
 
-Export:
         Return html
 
     End Function
