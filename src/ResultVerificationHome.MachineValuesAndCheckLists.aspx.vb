@@ -1,4 +1,3 @@
-Imports System.Data.OleDb
 Imports Cylaza.Mediware.CAS.Domain
 Imports System.Web.Services
 Imports Cylaza.Mediware.CAS.Core
@@ -19,13 +18,11 @@ Partial Class LR_ResultVerificationHome
         Try
 
 
-            Dim objLabResultDal = New LabResultBLL()
+            Dim objLabResultBLL = New LabResultBLL()
             Dim Machinetab As DataTable
-            Machinetab = New DataTable
             Dim sb As New StringBuilder
-            Dim sbClose As New StringBuilder
             Dim Grouptab As DataTable
-            Machinetab = objLabResultDal.GetMachineInterfaceDataForGroupTest(BmcSlno, PdCode)
+            Machinetab = objLabResultBLL.GetMachineInterfaceDataForGroupTest(BmcSlno, PdCode)
 
             If Not IsNothing(Machinetab) Then
                 If Machinetab.Rows.Count > 0 Then
@@ -35,27 +32,12 @@ Partial Class LR_ResultVerificationHome
 
                     Grouptab = v.ToTable(True, "mapcode", "pdc_desc")
 
-                    '=================================================================
-                    ' Getting Column Count
-                    '=================================================================
-
-                    Dim A = From aa In Grouptab
-                                  Group By Key = Convert.ToString(aa.Field(Of String)("mapcode"))
-                                      Into dd = Group
-                                Where Key = PdCode.Trim()
-                                Select Key
-
-
-                    Dim tlbSelectCount As Integer
-                    tlbSelectCount = A.Count()
-
-
                     '===================================
                     ' drawing table
                     sb.Append("<table id='tblGroupResult' style='width:100%;' class='RulledTable'>")
                     '=================================================
                     sb.Append("<tr>")
-                    sb.Append("<th>Date & Time</th><th>Value</th><th>Select " + sbClose.ToString() + " </th>")
+                    sb.Append("<th>Date & Time</th><th>Value</th><th>Select  </th>")
                     sb.Append("</tr>")
 
                     '=============================================
@@ -113,11 +95,10 @@ Partial Class LR_ResultVerificationHome
     Public Shared Function DrawMachineValues(BmcSlno As String, TestPdCode As String, PdCode As String, SmcSlno As String) As String
         Try
 
-            Dim objLabResultDal = New LabResultBLL()
+            Dim objLabResultBLL = New LabResultBLL()
             Dim Machinetab As DataTable
-            Machinetab = New DataTable
             Dim sb As New StringBuilder
-            Machinetab = objLabResultDal.GetMachineInterfaceData(BmcSlno, PdCode, TestPdCode, SmcSlno)
+            Machinetab = objLabResultBLL.GetMachineInterfaceData(BmcSlno, PdCode, TestPdCode, SmcSlno)
 
             If Not IsNothing(Machinetab) Then
                 If Machinetab.Rows.Count > 0 Then
@@ -165,22 +146,21 @@ Partial Class LR_ResultVerificationHome
     <WebMethod()>
     Public Shared Function DrawCheckAllTbl(paramData As Dictionary(Of String, String)) As String
         Try
-            Dim objLabResultDal = New LabResultBLL()
+            Dim objLabResultBLL = New LabResultBLL()
             Dim CheckTestCheck As DataTable
             Dim sb As New StringBuilder
-            Dim SysBmcCont As String = ""
-            CheckTestCheck = New DataTable
+            Dim BmcCnt As String = ""
 
             If paramData.ContainsKey("BmcCnt") Then
-                SysBmcCont = paramData("BmcCnt")
+                BmcCnt = paramData("BmcCnt")
             End If
             If paramData("DblVeri") = "Y" Then
-                CheckTestCheck = objLabResultDal.GetResultVerificationCheck(paramData("pdCode").Trim().Replace("'", "''").Replace(",", "','"), HttpContext.Current.Session("lbCode"), paramData("BmcSlno").Trim(), True, False, SysBmcCont)
+                CheckTestCheck = objLabResultBLL.GetResultVerificationCheck(paramData("pdCode").Trim().Replace("'", "''").Replace(",", "','"), HttpContext.Current.Session("lbCode"), paramData("BmcSlno").Trim(), True, False, BmcCnt)
             Else
                 If paramData("ProResult") = "Y" Then
-                    CheckTestCheck = objLabResultDal.GetResultVerificationCheck(paramData("pdCode").Trim().Replace("'", "''").Replace(",", "','"), HttpContext.Current.Session("lbCode"), paramData("BmcSlno").Trim(), False, True, SysBmcCont)
+                    CheckTestCheck = objLabResultBLL.GetResultVerificationCheck(paramData("pdCode").Trim().Replace("'", "''").Replace(",", "','"), HttpContext.Current.Session("lbCode"), paramData("BmcSlno").Trim(), False, True, BmcCnt)
                 Else
-                    CheckTestCheck = objLabResultDal.GetResultVerificationCheck(paramData("pdCode").Trim().Replace("'", "''").Replace(",", "','"), HttpContext.Current.Session("lbCode"), paramData("BmcSlno").Trim(), False, False, SysBmcCont)
+                    CheckTestCheck = objLabResultBLL.GetResultVerificationCheck(paramData("pdCode").Trim().Replace("'", "''").Replace(",", "','"), HttpContext.Current.Session("lbCode"), paramData("BmcSlno").Trim(), False, False, BmcCnt)
                 End If
             End If
 
@@ -245,18 +225,17 @@ Partial Class LR_ResultVerificationHome
     <WebMethod()>
     Public Shared Function DrawCheckAllTblForPreliminary(paramData As Dictionary(Of String, String)) As String
         Try
-            Dim objLabResultDal = New LabResultBLL()
+            Dim objLabResultBLL = New LabResultBLL()
             Dim CheckTestCheck As DataTable
             Dim sb As New StringBuilder
 
-            CheckTestCheck = New DataTable
             If paramData("DblVeri") = "Y" Then
-                CheckTestCheck = objLabResultDal.GetResultVerificationCheck(paramData("pdCode").Trim().Replace("'", "''").Replace(",", "','"), HttpContext.Current.Session("lbCode"), paramData("BmcSlno").Trim(), True, False, "")
+                CheckTestCheck = objLabResultBLL.GetResultVerificationCheck(paramData("pdCode").Trim().Replace("'", "''").Replace(",", "','"), HttpContext.Current.Session("lbCode"), paramData("BmcSlno").Trim(), True, False, "")
             Else
                 If paramData("ProResult") = "Y" Then
-                    CheckTestCheck = objLabResultDal.GetResultVerificationCheck(paramData("pdCode").Trim().Replace("'", "''").Replace(",", "','"), HttpContext.Current.Session("lbCode"), paramData("BmcSlno").Trim(), False, True, "")
+                    CheckTestCheck = objLabResultBLL.GetResultVerificationCheck(paramData("pdCode").Trim().Replace("'", "''").Replace(",", "','"), HttpContext.Current.Session("lbCode"), paramData("BmcSlno").Trim(), False, True, "")
                 Else
-                    CheckTestCheck = objLabResultDal.GetResultVerificationCheck(paramData("pdCode").Trim().Replace("'", "''").Replace(",", "','"), HttpContext.Current.Session("lbCode"), paramData("BmcSlno").Trim(), False, False, "")
+                    CheckTestCheck = objLabResultBLL.GetResultVerificationCheck(paramData("pdCode").Trim().Replace("'", "''").Replace(",", "','"), HttpContext.Current.Session("lbCode"), paramData("BmcSlno").Trim(), False, False, "")
                 End If
 
             End If
