@@ -1,5 +1,4 @@
 Imports System.Web.HttpContext
-Imports System.Data.SqlClient
 Imports Cylaza.Mediware.CAS.Domain
 Imports Cylaza.Mediware.CAS.Core
 Imports System.Text
@@ -8,8 +7,6 @@ Imports System.IO
 Imports System.Web.UI
 Imports System.Web.UI.WebControls
 Imports System.Web.UI.HtmlControls
-Imports Vb = Microsoft.VisualBasic
-Imports System.Math
 Imports System.Web
 Imports System.Web.Services
 
@@ -22,7 +19,6 @@ Partial Class LR_ResultVerificationHome
         Dim Ins As New InsuranceBLL()
         Dim Dt As New DataTable()
         Dim Sb As New StringBuilder()
-        Dim Dts As New DataTable()
 
         Sb.Append("")
         Dim Fil As String = ""
@@ -114,13 +110,11 @@ Partial Class LR_ResultVerificationHome
                         Sb.AppendLine("</Ul>")
                     End If
                 Case "TECHNICIAN"
-                    Dim BLLs As New LabResultBLL()
-                    Dim Dts1 As New DataTable()
-                    Dts1 = BLLs.GetLabTechnician(paramData("sFilter").Trim(), "")
-                    If Dts1.Rows.Count > 0 Then
+                    Dt = BLL.GetLabTechnician(paramData("sFilter").Trim(), "")
+                    If Dt.Rows.Count > 0 Then
 
                         Sb.AppendLine("<Ul>")
-                        For Each Dr As DataRow In Dts1.Rows
+                        For Each Dr As DataRow In Dt.Rows
 
                             Sb.AppendLine("<li><a href='javascript:void(0)' onclick=""javascript:InsertTechnicians('" & JsArg(Dr("LTC_DESC")) & "','" & JsArg(Dr("LT_CODE")) & "','" & JsArg(paramData("ctrl")) & "');"">" & HighlightMatch(Dr("LTC_DESC").ToString(), paramData("sFilter").Trim()) & "</a></li>")
                         Next
@@ -159,11 +153,6 @@ Partial Class LR_ResultVerificationHome
     Public Shared Function SavePrintBlock(paramData As Dictionary(Of String, String)) As String
         Dim BLL As New LabResultBLL()
         Dim objGenFun As New GenFunction()
-        Dim Dt As New DataTable()
-        Dim Sb As New StringBuilder()
-
-        Sb.Append("")
-        Dim Fil As String = ""
         Try
             objGenFun.CheckSession()
 
@@ -182,19 +171,12 @@ Partial Class LR_ResultVerificationHome
     <WebMethod()>
     Public Shared Function UpdateAllTestResultSatus(paramData As Dictionary(Of String, String)) As String
         Dim BLL As New LabResultBLL()
-        Dim Dt As New DataTable()
-        Dim Sb As New StringBuilder()
         Dim objGenFun As New GenFunction()
-        Dim objResultVerifyDTO As New LabResultVerifyDTO()
-
-        Sb.Append("")
-        Dim Fil As String = ""
         Try
             objGenFun.CheckSession()
             Dim PDcodes As String = ""
             Dim pubReturnStr As String = ""
-            Dim _pdcodeall As String = paramData("pdCode").Trim()
-            PDcodes = _pdcodeall.TrimEnd(",")
+            PDcodes = paramData("pdCode").Trim().TrimEnd(",")
             pubReturnStr = BLL.UpdateALLResultChecking(paramData("BmcSlno"), paramData("type"), paramData("DblVeri"), paramData("ProvResult"), paramData("PgCode").Trim().TrimEnd(","), "'" + PDcodes.Trim().Replace("'", "''").Replace(",", "','") + "'")
 
             If IsNothing(pubReturnStr) Then
@@ -208,7 +190,6 @@ Partial Class LR_ResultVerificationHome
             End If
 
         Catch ex As Exception
-            Dim objProblogfile As New GenFunction()
             objGenFun.AddToLogFile("Method : " & System.Reflection.MethodBase.GetCurrentMethod().Name & " , Exception: " + ex.Message & " Exception Path : " & HttpContext.Current.Request.RawUrl, ex)
             Return "F"
         End Try
@@ -217,19 +198,12 @@ Partial Class LR_ResultVerificationHome
     <WebMethod()>
     Public Shared Function UpdateAllPreVerification(paramData As Dictionary(Of String, String)) As String
         Dim BLL As New LabResultBLL()
-        Dim Dt As New DataTable()
-        Dim Sb As New StringBuilder()
         Dim objGenFun As New GenFunction()
-        Dim objResultVerifyDTO As New LabResultVerifyDTO()
-
-        Sb.Append("")
-        Dim Fil As String = ""
         Try
             objGenFun.CheckSession()
             Dim PDcodes As String = ""
             Dim pubReturnStr As String = ""
-            Dim _pdcodeall As String = paramData("pdCode").Trim()
-            PDcodes = _pdcodeall.TrimEnd(",")
+            PDcodes = paramData("pdCode").Trim().TrimEnd(",")
             pubReturnStr = BLL.UpdateAllPreVerification(paramData("BmcSlno"), paramData("type"), paramData("DblVeri"), paramData("ProvResult"), paramData("PgCode").Trim().TrimEnd(","), "'" + PDcodes.Trim().Replace("'", "''").Replace(",", "','") + "'")
 
             If IsNothing(pubReturnStr) Then
@@ -243,7 +217,6 @@ Partial Class LR_ResultVerificationHome
             End If
 
         Catch ex As Exception
-            Dim objProblogfile As New GenFunction()
             objGenFun.AddToLogFile("Method : " & System.Reflection.MethodBase.GetCurrentMethod().Name & " , Exception: " + ex.Message & " Exception Path : " & HttpContext.Current.Request.RawUrl, ex)
             Return "F"
         End Try
@@ -253,32 +226,26 @@ Partial Class LR_ResultVerificationHome
     <WebMethod()>
     Public Shared Function UpdateTestResultSatus(paramData As Dictionary(Of String, String)) As String
         Dim BLL As New LabResultBLL()
-        Dim Dt As New DataTable()
-        Dim Sb As New StringBuilder()
         Dim objGenFun As New GenFunction()
         Dim objResultVerifyDTO As New LabResultVerifyDTO()
-        Dim string_result As New List(Of String)
-        Dim List_Result As New List(Of LabResultVerifyDTOList)
+        Dim pdCodeList As New List(Of String)
+        Dim resultItems As New List(Of LabResultVerifyDTOList)
 
-
-        Sb.Append("")
-        Dim Fil As String = ""
         Try
             objGenFun.CheckSession()
             With objResultVerifyDTO
                 If Not IsNothing(paramData("grouptype")) And paramData("grouptype") = "group" Then
                     Dim pdcode As String = ""
                     Dim pdcodesub As String = ""
-                    Dim bmc_cnt As String = ""
                     Dim dtpd As New DataTable
                     dtpd = BLL.Selecttestresult(paramData("smcslno").Trim, paramData("BmcSlno").Trim, paramData("PtNo").Trim)
                     If dtpd.Rows.Count > 0 Then
-                        For Each dtoreder As DataRow In dtpd.Rows
-                            string_result.Add(dtoreder("pd_code"))
-                            pdcodesub &= dtoreder("TSC_PDCODESUB") & ","
+                        For Each row As DataRow In dtpd.Rows
+                            pdCodeList.Add(row("pd_code"))
+                            pdcodesub &= row("TSC_PDCODESUB") & ","
                         Next
-                        Dim myList As List(Of String) = string_result.Distinct().ToList()
-                        Dim count As Integer = string_result.Distinct().Count
+                        Dim myList As List(Of String) = pdCodeList.Distinct().ToList()
+                        Dim count As Integer = pdCodeList.Distinct().Count
                         For Each pdcodes As String In myList
                             pdcode = pdcode + "" + pdcodes + ","
                         Next
@@ -288,10 +255,10 @@ Partial Class LR_ResultVerificationHome
                             _resultverify.pdcodemain = paramData("pdcodemain")
                             _resultverify.PdCodeSub = dtpd.Rows(d)("TSC_PDCODESUB")
                             _resultverify.bmc_cnt = dtpd.Rows(d)("BMC_CNT")
-                            List_Result.Add(_resultverify)
+                            resultItems.Add(_resultverify)
 
                         Next
-                        .itemlist = List_Result
+                        .itemlist = resultItems
 
                         pdcode = pdcode.TrimEnd(",")
                         If count > 1 Then
@@ -352,7 +319,6 @@ Partial Class LR_ResultVerificationHome
                 Return "F"
             End If
         Catch ex As Exception
-            Dim objProblogfile As New GenFunction()
             objGenFun.AddToLogFile("Method : " & System.Reflection.MethodBase.GetCurrentMethod().Name & " , Exception: " + ex.Message & " Exception Path : " & HttpContext.Current.Request.RawUrl, ex)
             Return "F"
         End Try
