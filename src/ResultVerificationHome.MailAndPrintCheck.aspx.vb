@@ -45,9 +45,8 @@ Partial Class LR_ResultVerificationHome
                 mailAddress = TblName.Rows(0)("PTC_EMAIL").ToString()
                 patName = TblName.Rows(0)("PTC_PTNAME").ToString()
             End If
-            Dim tblCommon As New Table()
             Dim bizMenu As New Cylaza.Mediware.CAS.Domain.MenuBLL()
-            dtMenuDetails = bizMenu.GetUserMenuData(CStr(HttpContext.Current.Session("HoCode")), CStr(HttpContext.Current.Session("UserCode")), CStr(HttpContext.Current.Session("UserName")), "LR", "S", "")
+            dtMenuDetails = bizMenu.GetUserMenuData(HttpContext.Current.Session("HoCode"), HttpContext.Current.Session("UserCode"), HttpContext.Current.Session("UserName"), "LR", "S", "")
             i = 0
             i = dtMenuDetails.Select("CMENU_UNIQUEID='ALLOW_TO_VIEW_HIDDEN_RESU'").Count
             dtPrint = New DataTable
@@ -61,7 +60,6 @@ Partial Class LR_ResultVerificationHome
             dtPrint.Columns.Add("PGCODE")
             dtPrint.Columns.Add("SMC_SLNO")
 
-            dTp = New DataTable
             dTp = bizLR.GetSelectedResultForMail(paramData("BmcSlno"))
             If dTp.Rows.Count > 0 Then
                 mailAddress = dTp.Rows(0)("BMC_EMAIL").ToString()
@@ -155,13 +153,7 @@ Partial Class LR_ResultVerificationHome
     <WebMethod()> _
     Public Shared Function CheckLabResultVerifiedAndPrinted(ByVal paramData As Dictionary(Of String, String)) As String
         Dim BizLabResultBLL As New LabResultBLL
-        Dim dt As DataTable = New DataTable
-        Dim verifyDto As Cylaza.Mediware.CAS.Core.LabResultVerifyDTO
-        Dim htmlOutput As New StringBuilder()
         Dim genFun = New GenFunction()
-        verifyDto = New LabResultVerifyDTO()
-        Dim gn As New GenFunction
-        htmlOutput.Append("")
         Dim bmSlNo = ""
         Dim PdSubCode = ""
         Dim cntCheck As String = ""
