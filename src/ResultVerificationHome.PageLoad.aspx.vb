@@ -32,7 +32,7 @@ Partial Public Class LR_ResultVerificationHome
             hdnDiagnosticCenter.Value = objLab.DiagnosticCenter
             LoadRights()
             Dim cnt As Int32 = 0
-            cnt = ((CType(Me.ViewState("Rights"), DataTable))).Select("CMENU_UNIQUEID='DOUBLE_VERI_TESTAPPROVAL'").Count
+            cnt = CType(Me.ViewState("Rights"), DataTable).Select("CMENU_UNIQUEID='DOUBLE_VERI_TESTAPPROVAL'").Count
             If cnt > 0 Then
                 lblDblVeri.Visible = True
                 chkDoubleVeri.Visible = True
@@ -71,7 +71,7 @@ Partial Public Class LR_ResultVerificationHome
             Dim lstItm As ListItem
             Dim labCode As String = ""
             If IsNothing(Session("LbCode")) Then
-                labCode = New LabResultBLL().GetLabOutLet(Session("HoCode").ToString().Trim()).Trim()
+                labCode = objLR.GetLabOutLet(Session("HoCode").ToString().Trim()).Trim()
             Else
                 labCode = Session("LbCode").ToString()
             End If
@@ -120,7 +120,6 @@ Partial Public Class LR_ResultVerificationHome
             lstItm.Selected = True
 
         Catch ex As Exception
-            Dim _genFn As New GenFunction
             _genFn.AddToLogFile("Method : " & System.Reflection.MethodBase.GetCurrentMethod().Name & " , Exception: " & ex.Message &
                                                                       " Exception Path : " & Web.HttpContext.Current.Request.RawUrl, ex, "", "")
             _genFn.RunScript(Me, "ShowError('Error','Something wrong happens ');", True)
@@ -155,9 +154,7 @@ Partial Public Class LR_ResultVerificationHome
 #Region "LoadRights"
     Private Sub LoadRights()
         Dim objMen As New MenuBLL
-        Dim objUsrRights As DataTable = New DataTable
-        Dim sbLeft As New StringBuilder
-        Dim strChildMenus As String = ""
+        Dim objUsrRights As DataTable
         objUsrRights = objMen.GetUserMenuData(Session("HoCode"), Session("UserCode"), Session("UserName"), "LR", "S", "")
         Me.ViewState("Rights") = objUsrRights
     End Sub
@@ -167,14 +164,12 @@ Partial Public Class LR_ResultVerificationHome
     Public Sub FillProcedures(Optional ByVal CalFrm As Char = "N")
         Dim dt As DataTable = New DataTable
         Dim iCnt As Integer
-        Dim Det, NscCodeArray, SelNsc As String
-        Dim LiStr, LiStrAct, ChkStr As String
-        LiStr = "" : LiStrAct = "" : ChkStr = "" : Det = "" : SelNsc = ""
-        dt.Clear()
+        Dim Det, SelNsc As String
+        Dim LiStrAct, ChkStr As String
+        LiStrAct = "" : ChkStr = "" : Det = "" : SelNsc = ""
         iCnt = 0
-        NscCodeArray = ""
-        Dim objRdlBLL = New LabResultBLL
-        dt = objRdlBLL.GetProcedureGroups(Request("Module"), Session("UserCode"))
+        Dim objLRBLL = New LabResultBLL
+        dt = objLRBLL.GetProcedureGroups(Request("Module"), Session("UserCode"))
 
         If Not IsNothing(Session("PgCode")) Then
             hdnNSCode.Value = Session("PgCode")
