@@ -1,4 +1,4 @@
--- Verification seed (issue 3): bills B01xx, samples S01xx.
+-- Verification seed: bills B01xx, samples S01xx.
 
 -- Bill B0101 (John Mathew): one bill that reaches each branch of the result list, all waiting for their check.
 INSERT INTO BILL (BMC_SLNO, BM_NO, BMD_DATE, PT_NO, PTC_NAME, BMC_MOBILENO, BMC_EMAIL, MH_CODE, LB_CODE) VALUES

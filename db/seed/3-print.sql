@@ -1,4 +1,4 @@
--- Seed of issue 4 (print, mail, result-ready SMS, print blocks): bills B02xx, samples S02xx.
+-- Print seed (print, mail, result-ready SMS, print blocks): bills B02xx, samples S02xx.
 INSERT INTO BILL (BMC_SLNO, BM_NO, BMD_DATE, PT_NO, PTC_NAME, BMC_MOBILENO, BMC_EMAIL, MH_CODE, LB_CODE) VALUES
     ('B0201', 'BL-2001', '2026-12-02 09:00:00', 'P001', 'John Mathew', '9000000001', 'john.mathew@example.com', 'H01', 'L01'),
     ('B0202', 'BL-2002', '2026-12-02 09:10:00', 'P002', 'Mary Thomas', '9000000002', NULL, 'H01', 'L01'),

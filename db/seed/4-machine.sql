@@ -1,4 +1,4 @@
--- Machine-interface results and formulas (issue 5): bills B03xx, samples S03xx.
+-- Machine-interface results and formulas: bills B03xx, samples S03xx.
 
 -- A formula that names a character test (a set-up slip the page reports).
 INSERT INTO PROCEDURES (PD_CODE, PDC_DESC, PG_CODE, MH_CODE, PDC_GROUP, PDC_NORMTYPE, PDC_VIEWINCHECKING, PDC_FORMULA,
